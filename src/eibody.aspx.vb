@@ -13,7 +13,6 @@ Imports System.Web.UI
 Imports System.Web.UI.WebControls
 Imports System.Data
 Imports System.Data.SqlClient
-Imports System.Data.SqlDbType
 Imports System.Security.AccessControl
 Imports System.Threading
 Imports System.Security.Cryptography
