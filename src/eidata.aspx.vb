@@ -120,7 +120,6 @@ Response.Redirect("xeibuild.aspx?eifullbuild=TRUE")
 
 On Error GoTo 10
 
-eicatalog1 = eisettingval(Array.BinarySearch(eisettingvar, "catalog"))
 eidefaultrootpath = eisettingval(Array.BinarySearch(eisettingvar, "defaultrootpath"))
 eiuncshare = eisettingval(Array.BinarySearch(eisettingvar, "uncshare"))
 eismtpservernameoripaddress = eisettingval(Array.BinarySearch(eisettingvar, "smtpservernameoripaddress"))
@@ -238,7 +237,7 @@ Dim eiheaders() As String
  For Each eisd In eiheaders
  eiddtable.Columns.Add(eisd)
  Next
- Dim eii3 As Integer = 1
+ Dim eii3 As Integer = 0
  Dim eiline3 As String
  Dim eiddrow As DataRow
  Dim eij3 As Integer
