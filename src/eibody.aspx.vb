@@ -757,6 +757,8 @@ eibackendipcheckdone:
 
         eihelptext1.Text = HttpUtility.HtmlEncode(eierrdesc)
 
+        eihelptext1.Enabled = True
+        eihelptext1.Visible = True
         eihelpdiv1.Disabled = False
         eihelpdiv1.Visible = True
         eibodyframediv1.Disabled = True
@@ -771,12 +773,12 @@ eibackendipcheckdone:
     Private Sub checklayoutfiles(ByVal x As String)
         On Error Resume Next
 
-        eilayout = IO.File.ReadAllLines(x & "\EILAYOUT.INI")
+        eilayout = IO.File.ReadAllLines(x & "\eilayout.ini")
 
         If eilayout.GetLength(0) < 1 Then
-            If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\EILAYOUT.INI", 1) Then
+            If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\eilayout.ini", 1) Then
                 My.Computer.FileSystem.WriteAllText(MapPath(eivirtpathtoselecteditem) & "\eilayout.ini", "1and1=2", False)
-                eilayout = IO.File.ReadAllLines(x & "\EILAYOUT.INI")
+                eilayout = IO.File.ReadAllLines(x & "\eilayout.ini")
 
             End If
 
@@ -861,6 +863,7 @@ eibackendipcheckdone:
         If Not eilayoutval(Array.BinarySearch(eilayoutvar, "mailfrom")) Is Nothing Then
             textbox3.Text = eilayoutval(Array.BinarySearch(eilayoutvar, "mailfrom"))
         End If
+        eimailfrom = textbox3.Text
 
         If textbox3.Text = "" Then
             textbox3.Text = ""
@@ -1628,7 +1631,7 @@ eieditipcheckdone:
         eiframetransparency = eisettingval(Array.BinarySearch(eisettingvar, "frametransparency"))
         eifilelistbackcolour1 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour1"))
         eifilelistbackcolour2 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour2"))
-        eifilelistheadercolour = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour2"))
+        eifilelistheadercolour = eisettingval(Array.BinarySearch(eisettingvar, "filelistheadercolour"))
 
         If My.Computer.FileSystem.FileExists(MapPath(".") & "\eisettings.ini") Then
             eisettings = IO.File.ReadAllLines(MapPath(".") & "\eisettings.ini")
@@ -1845,7 +1848,7 @@ eieditipcheckdone:
 
 
         eisupportlabel1.Text += "<br><br>Your IP address is: " & Request.UserHostAddress.ToString() & vbCrLf
-        eisupportlabel1.Text += "<br><br>Your Hostname is: " & System.Net.Dns.GetHostEntry(Context.Request.UserHostAddress).ToString() & vbCrLf
+        eisupportlabel1.Text += "<br><br>Your Hostname is: " & System.Net.Dns.GetHostEntry(Context.Request.UserHostAddress).HostName & vbCrLf
 
         eisupportlabel1.Text += "<br><br>Your Server's ip address is: " & Request.ServerVariables("local_addr").ToString & vbCrLf
         eisupportlabel1.Text += "<br><br>Your Server's hostname is: " & System.Net.Dns.GetHostName() & vbCrLf
