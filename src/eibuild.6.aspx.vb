@@ -13,8 +13,8 @@ Partial Public Class eibuild
     ''' </summary>
     Protected Sub Build()
 
-        ' This is the physical path of this page's folder. Image names are appended after a
-        ' backslash, so they are taken relative to this folder and may include subfolders.
+        ' This is the physical path of this page's folder. Image names are appended after a path
+        ' separator, so they are taken relative to this folder and may include subfolders.
         Dim eiasffolder As String = MapPath(".")
 
         ' eiwritefilecontents is one shared buffer. Each file's text starts with a plain
@@ -738,7 +738,7 @@ Partial Public Class eibuild
         pPointcolor0_2 = ColorTranslator.FromHtml(eibg0colour2)
         bGradient0 = New System.Drawing.Drawing2D.LinearGradientBrush(pPointStart, pPointEnd, pPointcolor0_1, pPointcolor0_2)
         g0.FillRectangle(bGradient0, 0, 0, 1, eibg0imageheight)
-        imageBackg0.Save(eiasffolder & "\" & eibg0imagename, Imaging.ImageFormat.Png)
+        imageBackg0.Save(eiasffolder & "/" & eibg0imagename, Imaging.ImageFormat.Png)
         imageBackg0.Dispose()
         g0.Dispose()
 
@@ -764,7 +764,7 @@ Partial Public Class eibuild
         ' outside the bitmap and is clipped. Example: a height of 24 colours row 23 with the tab
         ' colour.
         g1.DrawLine(bticks0, 0, eibg1imageheight - 1, 0, eibg1imageheight)
-        imageBackg1.Save(eiasffolder & "\" & eibg1imagename, Imaging.ImageFormat.Png)
+        imageBackg1.Save(eiasffolder & "/" & eibg1imagename, Imaging.ImageFormat.Png)
         imageBackg1.Dispose()
         g1.Dispose()
 
@@ -780,7 +780,7 @@ Partial Public Class eibuild
         imageBackg2 = New Bitmap(1, eibg2imageheight)
         g2 = Graphics.FromImage(imageBackg2)
         g2.FillRectangle(bGradient2, 0, 0, 1, eibg2imageheight)
-        imageBackg2.Save(eiasffolder & "\" & eibg2imagename, Imaging.ImageFormat.Png)
+        imageBackg2.Save(eiasffolder & "/" & eibg2imagename, Imaging.ImageFormat.Png)
         imageBackg2.Dispose()
         g2.Dispose()
 
@@ -797,7 +797,7 @@ Partial Public Class eibuild
         imageBackg3 = New Bitmap(1, eibg3imageheight)
         g3 = Graphics.FromImage(imageBackg3)
         g3.FillRectangle(bGradient3, 0, 0, 1, eibg3imageheight)
-        imageBackg3.Save(eiasffolder & "\" & eibg3imagename, Imaging.ImageFormat.Png)
+        imageBackg3.Save(eiasffolder & "/" & eibg3imagename, Imaging.ImageFormat.Png)
         imageBackg3.Dispose()
         g3.Dispose()
 
@@ -814,7 +814,7 @@ Partial Public Class eibuild
         imageBackg4 = New Bitmap(1, eibg4imageheight)
         g4 = Graphics.FromImage(imageBackg4)
         g4.FillRectangle(bGradient4, 0, 0, 1, eibg4imageheight)
-        imageBackg4.Save(eiasffolder & "\" & eibg4imagename, Imaging.ImageFormat.Png)
+        imageBackg4.Save(eiasffolder & "/" & eibg4imagename, Imaging.ImageFormat.Png)
         imageBackg4.Dispose()
         g4.Dispose()
 
@@ -830,7 +830,7 @@ Partial Public Class eibuild
         imageBackg5 = New Bitmap(1, eibg5imageheight)
         g5 = Graphics.FromImage(imageBackg5)
         g5.FillRectangle(bGradient5, 0, 0, 1, eibg5imageheight)
-        imageBackg5.Save(eiasffolder & "\" & eibg5imagename, Imaging.ImageFormat.Png)
+        imageBackg5.Save(eiasffolder & "/" & eibg5imagename, Imaging.ImageFormat.Png)
         imageBackg5.Dispose()
         g5.Dispose()
 
@@ -846,7 +846,7 @@ Partial Public Class eibuild
         imageBackg6 = New Bitmap(1, eibg6imageheight)
         g6 = Graphics.FromImage(imageBackg6)
         g6.FillRectangle(bGradient6, 0, 0, 1, eibg6imageheight)
-        imageBackg6.Save(eiasffolder & "\" & eibg6imagename, Imaging.ImageFormat.Png)
+        imageBackg6.Save(eiasffolder & "/" & eibg6imagename, Imaging.ImageFormat.Png)
         imageBackg6.Dispose()
         g6.Dispose()
 
@@ -858,7 +858,7 @@ Partial Public Class eibuild
         imageBackg6body = New Bitmap(1, eibg1imageheight)
         g6body = Graphics.FromImage(imageBackg6body)
         g6body.FillRectangle(bGradient1, 0, 0, 1, eibg1imageheight)
-        imageBackg6body.Save(eiasffolder & "\" & eibg1imagename, Imaging.ImageFormat.Png)
+        imageBackg6body.Save(eiasffolder & "/" & eibg1imagename, Imaging.ImageFormat.Png)
         imageBackg6body.Dispose()
         g6body.Dispose()
 
