@@ -7,6 +7,10 @@ Partial Class eibuild
     Inherits System.Web.UI.Page
 
     Protected Sub eibuildsubmitbutton1Clk()
+        ' These two texts have no boxes; they are kept as the settings file holds them.
+        readsettingsfiles()
+        einocontentpagepretext = eisettingval(Array.BinarySearch(eisettingvar, "nocontentpagepretext"))
+        einocontentpageposttext = eisettingval(Array.BinarySearch(eisettingvar, "nocontentpageposttext"))
         eiwritefilecontents = "defaultrootpath=" & defaultrootpath.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "directoriestoignore=" & directoriestoignore.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "dontshowsecureitems=" & dontshowsecureitems.Text & ControlChars.NewLine
@@ -117,9 +121,11 @@ Partial Class eibuild
         eiwritefilecontents = eiwritefilecontents & "bg6imageheight=" & bg6imageheight.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "bg6imagename=" & bg6imagename.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "defaultfont=" & defaultfont.Text & ControlChars.NewLine
+        eiwritefilecontents = eiwritefilecontents & "defaultfontcolour=" & defaultfontcolour.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "defaultfontsize=" & defaultfontsize.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "defaultfontweight=" & defaultfontweight.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "defaultfontdecoration=" & defaultfontdecoration.Text & ControlChars.NewLine
+        eiwritefilecontents = eiwritefilecontents & "defaultfonthoverdecoration=" & defaultfonthoverdecoration.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "headertextfont=" & headertextfont.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "headertextfontsize=" & headertextfontsize.Text & ControlChars.NewLine
         eiwritefilecontents = eiwritefilecontents & "headertextfontweight=" & headertextfontweight.Text & ControlChars.NewLine
