@@ -216,6 +216,7 @@ Partial Public Class eibuild
 
 
     Protected Sub eibuildupdate_Click(ByVal sender As Object, ByVal e As EventArgs) Handles eibuildupdate.Click
+        eierrorchecksettingsfiles()
         eibuildupdateClk()
     End Sub
 
