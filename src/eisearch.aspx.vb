@@ -63,7 +63,7 @@ Partial Public Class eisearch
             eisearchresultslistdropdown4.Items.Add("*")
             eisearchresultslistdropdown4.Items.Add("*List")
             For Each eicat1filetype As String In eifilestoincludeinsearchoptions
-                eisearchresultslistdropdown4.Items.Add(eicat1filetype)
+                eisearchresultslistdropdown4.Items.Add(LCase(eicat1filetype))
             Next
             eisearchresultslistdropdown4.DataBind()
 
@@ -298,6 +298,7 @@ Partial Public Class eisearch
 
     End Function
     Private Function validatekey1(ByVal seperatekey As String, ByVal varkey As Integer) As Boolean
+        On Error GoTo 10
         Dim eiserialreg As String = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\EasyIntranet\" + My.Computer.FileSystem.GetName(MapPath(".")), "SerialNumber", Nothing)
         Dim eikeycode As String
         Dim eikeycode2 As String
@@ -354,6 +355,7 @@ Partial Public Class eisearch
         Else
             validatekey1 = False
         End If
+10:
     End Function
     Private Function eitrialvalid() As Boolean
         'EXPIRED OR VALID
@@ -783,7 +785,7 @@ Partial Public Class eisearch
                     eifolderstring = ""
                     For Each eistring As String In eifilepath.Split("/")
                         If eistring.Contains(eiorderingchar) Then
-                            Dim eistringarray() As String = eistring.Split("~")
+                            Dim eistringarray() As String = eistring.Split(eiorderingchar)
                             eifolderstring = eifolderstring + eistringarray(1) + "/"
                         Else
                             eifolderstring = eifolderstring + eistring + "/"
@@ -1164,7 +1166,7 @@ Partial Public Class eisearch
             Array.Sort(eisettings)
             ReDim eisettingvar(UBound(eisettings))
             ReDim eisettingval(UBound(eisettings))
-            On Error GoTo 10
+            On Error Resume Next
             For d = LBound(eisettings) To UBound(eisettings)
                 eisettingsarray = eisettings(d).Split("=")
 
