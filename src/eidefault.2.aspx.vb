@@ -273,6 +273,7 @@ Public Class eidefault
         Dim eishortkeystring As String
         Dim eiarrayval4 As Integer
 
+        On Error GoTo 10
         eikeystring = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SOFTWARE\EasyIntranet\" & My.Computer.FileSystem.GetName(MapPath(".")), "SerialNumber", Nothing)
 
         If Request.ServerVariables("local_addr") = "203.0.113.10" Then
@@ -329,6 +330,8 @@ Public Class eidefault
         Else
             Return False
         End If
+10:
+        Return False
 
     End Function
 
@@ -511,6 +514,8 @@ Public Class eidefault
             On Error GoTo 0
         Else
             Response.Redirect("eibuild.aspx?eifullbuild=TRUE&" & 365)
+            exitsub = 1
+            Exit Sub
         End If
 
         GoTo 20
@@ -876,12 +881,12 @@ Public Class eidefault
 
     Private Sub checklayoutfiles(ByVal x As String)
         On Error Resume Next
-        eilayout = File.ReadAllLines(x & "\" & "EILAYOUT.INI")
+        eilayout = File.ReadAllLines(x & "\" & "eilayout.ini")
 
         If eilayout.GetLength(0) < 1 Then
-            If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\" & "EILAYOUT.INI", True) Then
+            If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\" & "eilayout.ini", True) Then
                 My.Computer.FileSystem.WriteAllText(MapPath(eivirtpathtoselecteditem) & "\" & "eilayout.ini", "1and1=2", False)
-                eilayout = File.ReadAllLines(x & "\" & "EILAYOUT.INI")
+                eilayout = File.ReadAllLines(x & "\" & "eilayout.ini")
             End If
         End If
 
@@ -900,7 +905,6 @@ Public Class eidefault
             For eiarrayval1 As Integer = LBound(eiarray4) + 2 To UBound(eiarray4)
                 eilayoutval(eiarrayval) = eilayoutval(eiarrayval) & "=" & eiarray4(eiarrayval1)
             Next
-            On Error GoTo 0
         Next
         If Not eilayoutval(Array.BinarySearch(eilayoutvar, "bookmodeon")) Is Nothing Then
             eibookmodeon = eilayoutval(Array.BinarySearch(eilayoutvar, "bookmodeon"))
