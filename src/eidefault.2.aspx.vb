@@ -564,13 +564,13 @@ Public Class eidefault
         eiptsi = eiptsi.Replace("\", "/")
         eivirtpathtoselecteditem = eivirtpath & eidefaultrootpath & eiptsi
         If eiptsi.Contains("/.") Then
-            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
+            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Server.UrlEncode(Request.QueryString("eiptsi")))
         End If
         If eiptsi.Contains("..") Then
-            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
+            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Server.UrlEncode(Request.QueryString("eiptsi")))
         End If
         If eiptsi.Contains("./") Then
-            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
+            Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Server.UrlEncode(Request.QueryString("eiptsi")))
         End If
 
     End Sub
