@@ -513,7 +513,7 @@ Public Class eidefault
             Next
             On Error GoTo 0
         Else
-            Response.Redirect("eibuild.aspx?eifullbuild=TRUE&" & 365)
+            Response.Redirect("eibuild.aspx?eifullbuild=TRUE&" & 365, False)
             exitsub = 1
             Exit Sub
         End If
