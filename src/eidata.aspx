@@ -23,7 +23,7 @@
                 </asp:Repeater>
             </div>
             <div id="eidataframediv2" runat="server">
-                <asp:DataGrid ID="eidatalistresultslist2" runat="server" />
+                <asp:DataGrid ID="eidatalistresultslist2" runat="server" EnableViewState="false" />
             </div>
         </div>
     </form>

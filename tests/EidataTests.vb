@@ -1,0 +1,46 @@
+Imports System.IO
+Imports System.Net
+Imports Xunit
+
+Public Class EidataTests
+    Private ReadOnly browser As New Site()
+
+    ' A folder of the content root with a data.csv; the browser's session admitted by eidefault.aspx's trial check.
+    Public Sub New()
+        browser.EnsureBuilt()
+        Dim folder As String = Path.Combine(Site.Folder, "Intranet_Content", "datatest")
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "data.csv"), "id,FName,LName" & vbLf & "7,Ann,Lee" & vbLf & "8,Bob,Ray" & vbLf)
+    End Sub
+
+    ' The top page starts a new session; the frame it loads runs the licence and trial check in it.
+    Private Sub VisitEidefault()
+        browser.Get("eidefault.aspx")
+        browser.Get(Net.WebUtility.HtmlDecode(Text.RegularExpressions.Regex.Match(browser.LastPage, "id=""eiiframesf2""[^>]* src=""([^""]+)""").Groups(1).Value))
+    End Sub
+
+    <Fact>
+    Public Sub ListShowsEveryLineOfTheCsv()
+        VisitEidefault()
+        Assert.Equal(HttpStatusCode.OK, browser.Get("eidata.aspx?eitp=eidata&eiptsi=datatest").StatusCode)
+        Assert.Contains("7 Ann Lee", browser.LastPage)
+        Assert.Contains("8 Bob Ray", browser.LastPage)
+    End Sub
+
+    <Fact>
+    Public Sub GridLinksEachRowAndItsButtonGoesBackToTheList()
+        VisitEidefault()
+        browser.Get("eidata.aspx?eitp=eidata&eiptsi=datatest&gridview=on")
+        Assert.Contains("<a href=""eidefault.aspx?eiptsi=8"" target=""_blank"">8</a>", browser.LastPage)
+        Assert.Contains("<a href=""eidefault.aspx?dispdir=true&amp;eiptsi=Ray"" target=""_blank"">Ray</a>", browser.LastPage)
+        Assert.DoesNotContain(">id</a></td><td", browser.LastPage.Substring(browser.LastPage.IndexOf("</tr>")))
+        Dim answer = browser.PostBack("eidata.aspx?eitp=eidata&eiptsi=datatest&gridview=on", New Dictionary(Of String, String) From {{"eidatalistresultslistbutton1", "x"}})
+        Assert.Equal("eidata.aspx?eitp=eidata&eiptsi=datatest", answer.Headers.Location.OriginalString.TrimStart("/"c))
+    End Sub
+
+    <Fact>
+    Public Sub SessionNotAdmittedGoesToNoLicense()
+        Dim answer = browser.Get("eidata.aspx?eitp=eidata&eiptsi=datatest")
+        Assert.Equal("/eierror.aspx?error=nolicense", answer.Headers.Location.OriginalString)
+    End Sub
+End Class
