@@ -173,6 +173,8 @@ Public Class EibuildTests
     Public Sub LockDownAnswersWithTheErrorOfTheMissingWindowsParts()
         Dim browser As New Site()
         browser.EnsureBuilt()
+        ' A secure area of the default settings, whose access list the button sets for a Windows account.
+        IO.Directory.CreateDirectory(IO.Path.Combine(Site.Folder, "Intranet_Content", "Staff Area"))
         browser.Get(Admin)
         Assert.Equal(HttpStatusCode.OK, browser.PostBack(Admin, New Dictionary(Of String, String) From {{"eibuildlockdownntfsandcopytemplate", "Lock"}}).StatusCode)
         Assert.NotEqual("", Label(browser, "eibuildupdatepanel1Label1"))
