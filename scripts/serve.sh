@@ -19,7 +19,9 @@ stop
 
 dotnet build "$root/src/App.vbproj" -c Release -o "$run/build" -nologo -v q
 [ "${EI_FRESH:-0}" = 1 ] && rm -rf "$site"
-mkdir -p "$site/bin" "$site/App_Data/registry" "$run"
+# The content root and home folder of the default settings: eidefault makes them only where Windows' access check
+# lets it, and that check can't answer yes here.
+mkdir -p "$site/bin" "$site/App_Data/registry" "$site/Intranet_Content/a~Home" "$run"
 cp "$run/build/App.dll" "$run/build/CIODMLib.dll" "$site/bin/"
 (cd "$root/src" && find . -type f ! -name '*.vb' ! -name '*.vbproj' ! -path './bin/*' ! -path './obj/*' -exec cp --parents {} "$site/" \;)
 

@@ -15,7 +15,7 @@
         <div id="eiheaderdiv1" runat="server" visible="false"></div>
         <div id="eisinglelevelmenudiv1" runat="server" visible="false"></div>
         <div id="eimultilevelmenudiv1" runat="server" visible="false">
-            <asp:Menu ID="eimultilevelmenu1" runat="server" Orientation="Horizontal" />
+            <asp:Menu ID="eimultilevelmenu1" runat="server" Orientation="Horizontal" RenderingMode="Table" />
         </div>
         <div id="eisidemenubuttondiv1" runat="server" visible="false"></div>
         <div id="eisidemenunobuttondiv1" runat="server" visible="false"></div>
@@ -27,15 +27,15 @@
             <iframe id="eilowerbodyframe1" name="eilowerbodyframe1" runat="server" frameborder="0" src='<%# DataBinder.Eval(Session, "[eilowerbodyframe1]") %>'></iframe>
         </div>
         <div id="eisidediv1" runat="server" visible="false">
-            <table id="eisidetable1" runat="server">
-                <tr>
-                    <td><a id="eitimedate2" runat="server"></a></td>
-                </tr>
-                <tr>
-                    <td><div id="eisidelabeldiv1" runat="server"><asp:HyperLink ID="eisidelabel1" runat="server" /></div></td>
-                </tr>
-            </table>
             <div id="eisidetreeview1div1wrapper" runat="server">
+                <table id="eisidetable1" runat="server">
+                    <tr>
+                        <td><a id="eitimedate2" runat="server"></a></td>
+                    </tr>
+                    <tr>
+                        <td><div id="eisidelabeldiv1" runat="server"><asp:HyperLink ID="eisidelabel1" runat="server" /></div></td>
+                    </tr>
+                </table>
                 <div id="eisidetreeview1div1" runat="server">
                     <asp:TreeView ID="eisidetreeview1" runat="server" />
                 </div>
