@@ -122,7 +122,7 @@ Partial Class eibody
                 eibodyhtml1.InnerHtml += "</head><body id='eibodyerrorbody1'>" & vbCrLf
                 eibodyhtml1.InnerHtml += "<form><div id='eihelpdiv1'>" & vbCrLf
 
-                eibodyhtml1.InnerHtml = "<iframe id='eibodyframe1x' name='eibodyframe1x' src=" & Chr(34) & HttpUtility.HtmlEncode("file:///" & "\\" & eiptsi.Replace("/", "\")) & Chr(34) & " frameborder='0' ></iframe>" & vbCrLf
+                eibodyhtml1.InnerHtml += "<iframe id='eibodyframe1x' name='eibodyframe1x' src=" & Chr(34) & HttpUtility.HtmlEncode("file:///" & "\\" & eiptsi.Replace("/", "\")) & Chr(34) & " frameborder='0' ></iframe>" & vbCrLf
                 eibodyhtml1.InnerHtml += "</div></form></body></html>" & vbCrLf
                 eibodyhtml1.ID = "eibodyerrorhtml1"
                 eibodyhtml1.DataBind()
@@ -198,8 +198,12 @@ Partial Class eibody
                 Else
 
 
-
-                    Response.Redirect("http://" & eiptsi)
+                    Dim eiredirecturi As Uri = Nothing
+                    If Uri.TryCreate("http://" & eiptsi, UriKind.Absolute, eiredirecturi) AndAlso eiredirecturi.Host = LCase(Request.Url.Host) Then
+                        Response.Redirect("http://" & eiptsi)
+                    Else
+                        Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Server.UrlEncode(Request.QueryString("eiptsi")))
+                    End If
 
                 End If
 
@@ -431,7 +435,9 @@ Partial Class eibody
     End Sub
 
     Protected Sub eibardiv4applybutton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles eibardiv4applybutton1.Click
-        eilayoutchange()
+        If caniaccessdir(MapPath(eivirtpathtoselecteditem), 1) Or caniaccessfile(MapPath("eisettings.ini"), 1) Then
+            eilayoutchange()
+        End If
     End Sub
 
     Private Sub eilayoutchange()
@@ -897,8 +903,8 @@ eibackendipcheckdone:
                 eibodyhtml1.InnerHtml += "</head><body id='eibodyerrorbody1'><form>" & vbCrLf
 
 
-                eibodyhtml1.InnerHtml += "<script language='JavaScript'>{window.open(" & Chr(34) & textbox1.Text.Replace("\\", "\").Replace("\", "\\") & Chr(34) & "," & Chr(34) & "_blank" & Chr(34) & "); }</script>"
-                eibodyhtml1.InnerHtml += "<div id='eiredirectdiv1' style='font-size:larger;' ><b><span id='eiredirecttext'><BR /><BR /><BR />A new window with the relevant content should have opened, if not click <a style='font-decoration:underline' href=" & textbox1.Text & " target=" & Chr(34) & "_blank" & Chr(34) & " >here</a></b></span></div>"
+                eibodyhtml1.InnerHtml += "<script language='JavaScript'>{window.open(" & Chr(34) & eijsstring(textbox1.Text.Replace("\\", "\")) & Chr(34) & "," & Chr(34) & "_blank" & Chr(34) & "); }</script>"
+                eibodyhtml1.InnerHtml += "<div id='eiredirectdiv1' style='font-size:larger;' ><b><span id='eiredirecttext'><BR /><BR /><BR />A new window with the relevant content should have opened, if not click <a style='font-decoration:underline' href=" & Chr(34) & HttpUtility.HtmlEncode(textbox1.Text) & Chr(34) & " target=" & Chr(34) & "_blank" & Chr(34) & " >here</a></b></span></div>"
                 eibodyhtml1.InnerHtml += "</form></body>" & vbCrLf
                 eibodyhtml1.ID = "eibodyerrorhtml1"
                 eibodyhtml1.DataBind()
@@ -914,7 +920,7 @@ eibackendipcheckdone:
                 eibodyhtml1.InnerHtml += "</head><body id='eibodyerrorbody1'>" & vbCrLf
                 eibodyhtml1.InnerHtml += "<form><div id='eihelpdiv1'>" & vbCrLf
 
-                eibodyhtml1.InnerHtml += "<iframe id='eibodyframe1x' name='eibodyframe1x' src='" & textbox1.Text & "' frameborder='0' ></iframe>" & vbCrLf
+                eibodyhtml1.InnerHtml += "<iframe id='eibodyframe1x' name='eibodyframe1x' src='" & HttpUtility.HtmlEncode(textbox1.Text) & "' frameborder='0' ></iframe>" & vbCrLf
                 eibodyhtml1.InnerHtml += "</div></form></body></html>" & vbCrLf
                 eibodyhtml1.ID = "eibodyerrorhtml1"
                 eibodyhtml1.DataBind()
@@ -990,7 +996,7 @@ eibackendipcheckdone:
                     Dim eiptsitemp As String = ""
                     For Each eiitem1 In eiptsi.Split("/")
                         If eiitem1.Contains(eiorderingchar) Then
-                            eiptsitemp += eiitem1.Split("~")(1) & "/"
+                            eiptsitemp += eiitem1.Split(eiorderingchar)(1) & "/"
                         Else
                             eiptsitemp += eiitem1 & "/"
 
@@ -1142,7 +1148,7 @@ eibackendipcheckdone:
                     End If
                 Next
             Catch ex As Exception
-                eiresulttext += "<BR /><BR /><BR />"
+                eiresulttext += "<BR /><BR /><BR />" & HttpUtility.HtmlEncode(ex.Message)
             End Try
         End If
 
@@ -1359,7 +1365,7 @@ eibackendipcheckdone:
                                 End If
                             Else
                                 eiseditemoverride = "0"
-
+                                Exit For
                             End If
                         Next
 
@@ -1370,10 +1376,10 @@ eibackendipcheckdone:
                 eiseditemoverride = "0"
 
             End If
+eieditipcheckdone:
             If eimyname = "Annonymous" Then
                 eiseditemoverride = "0"
             End If
-eieditipcheckdone:
 
             If Not eiuncshare = "0" Then
                 If eiseditemoverride = "1" Then
@@ -1425,11 +1431,13 @@ eieditipcheckdone:
                 End If
 
             Next
+        Else
+            eifiledcinfo2 = eifiledcinfo3
         End If
         Dim eilabel1x As String = ""
         For Each eiitem1 In eiptsi.Split("/")
             If eiitem1.Contains(eiorderingchar) Then
-                eilabel1x += eiitem1.Split("~")(1) & "/"
+                eilabel1x += eiitem1.Split(eiorderingchar)(1) & "/"
             Else
                 eilabel1x += eiitem1 & "/"
 
@@ -1628,10 +1636,12 @@ eieditipcheckdone:
         End If
 
 
+        On Error Resume Next
         eiframetransparency = eisettingval(Array.BinarySearch(eisettingvar, "frametransparency"))
         eifilelistbackcolour1 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour1"))
         eifilelistbackcolour2 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour2"))
         eifilelistheadercolour = eisettingval(Array.BinarySearch(eisettingvar, "filelistheadercolour"))
+        On Error GoTo 0
 
         If My.Computer.FileSystem.FileExists(MapPath(".") & "\eisettings.ini") Then
             eisettings = IO.File.ReadAllLines(MapPath(".") & "\eisettings.ini")
@@ -1764,7 +1774,7 @@ eieditipcheckdone:
 
                             End If
 
-                            If eioriptsi.StartsWith(eisecureareasbyloginitem & "/" & eimyname1) Then
+                            If (eioriptsi & "/").StartsWith(LCase(eisecureareasbyloginitem & "/" & eimyname1 & "/")) Then
 
                                 If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath & eidefaultrootpath & "/" & eisecureareasbyloginitem & "/" & eimyname1)) Then
                                     Dim eisecureareaprefixlength As Integer = (eisecureareasbyloginitem & "/" & eimyname1).Length
@@ -1772,7 +1782,8 @@ eieditipcheckdone:
                                     Exit For
                                 End If
                                 Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
-
+                            ElseIf eioriptsi.StartsWith(LCase(eisecureareasbyloginitem) & "/") Then
+                                Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
                             End If
 
 
@@ -1802,7 +1813,7 @@ eieditipcheckdone:
             Dim eielab1tempstr As String = ""
             For Each eiitem1x1 In eilabel1.Split("/")
                 If eiitem1x1.Contains(eiorderingchar) Then
-                    eielab1tempstr += eiitem1x1.Split("~")(1) & "/"
+                    eielab1tempstr += eiitem1x1.Split(eiorderingchar)(1) & "/"
                 Else
                     eielab1tempstr += eiitem1x1 & "/"
 

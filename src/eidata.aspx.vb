@@ -176,7 +176,7 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
     If eimyname2.Length <= 3 Then
   Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
-  If eiptsitmp.StartsWith(eistr3 & "/" & eimyname2) Then
+  If (eiptsitmp & "/").StartsWith(LCase(eistr3 & "/" & eimyname2 & "/")) Then
   If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath & eidefaultrootpath & "/" & eistr3 & "/" & eimyname2)) = True Then
    eijj = (eistr3 & "/" & eimyname2).Length
    eiret5 = eistr3 & eiptsi.Remove(0, eijj)
@@ -184,6 +184,8 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
   Else
    Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
+  ElseIf eiptsitmp.StartsWith(LCase(eistr3) & "/") Then
+  Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
  End If
  Next

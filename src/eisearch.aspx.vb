@@ -1227,14 +1227,15 @@ Partial Public Class eisearch
                     If eimyname.Length <= 3 Then
                         Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                     End If
-                    If eiskindir.StartsWith(eilogin + "/" + eimyname) Then
+                    If (eiskindir + "/").StartsWith(LCase(eilogin + "/" + eimyname + "/")) Then
                         If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath + eidefaultrootpath + "/" + eilogin + "/" + eimyname)) = True Then
                             eiskinlen = (eilogin + "/" + eimyname).Length
                             eicase = eilogin + Session("eiptsi").Remove(0, eiskinlen)
                         Else
                             Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                         End If
-
+                    ElseIf eiskindir.StartsWith(LCase(eilogin) + "/") Then
+                        Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                     End If
                 End If
             Next

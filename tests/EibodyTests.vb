@@ -35,6 +35,67 @@ Public Class EibodyTests
     End Sub
 
     <Fact>
+    Public Sub RedirectToAddressIsEncodedInTheFrameAndTheScript()
+        Dim address As String = "redirectto=http://example.org/a'b""c<d"
+        Assert.Contains("src='http://example.org/a&#39;b&quot;c&lt;d'", Body("eibody", ContentFolder("QuotedFrame", address, "redirecttonewwindow=False")))
+        Dim page As String = Body("eibody", ContentFolder("QuotedWindow", address, "redirecttonewwindow=True"))
+        Assert.Contains("window.open(""http://example.org/a\u0027b\u0022c\u003cd"",""_blank"")", page)
+        Assert.Contains("href=""http://example.org/a&#39;b&quot;c&lt;d""", page)
+    End Sub
+
+    <Fact>
+    Public Sub WebAddressAsLocationIsRedirectedToOnlyOnThisHost()
+        Dim browser As New Site()
+        Dim here As String = Site.Url & "eierror.aspx"
+        Assert.Equal(here, browser.Get("eibody.aspx?eitp=eibody&eiptsi=" & WebUtility.UrlEncode(here)).Headers.Location.OriginalString)
+        Dim answer = browser.Get("eibody.aspx?eitp=eibody&eiptsi=" & WebUtility.UrlEncode("http://example.org/moved.htm"))
+        Assert.StartsWith("/eierror.aspx?error=accessdenied&eitp=eibody&eiptsi=http", answer.Headers.Location.OriginalString)
+    End Sub
+
+    ' In a secure area each user has a folder named by their login; eibody calls a user who isn't signed in "Annonymous".
+    <Theory>
+    <InlineData("Annonymous", True)>
+    <InlineData("Annonymousx", False)>
+    <InlineData("Someone", False)>
+    Public Sub SecureAreaOpensOnlyTheUsersOwnFolder(ByVal owner As String, ByVal allowed As Boolean)
+        Dim browser As New Site()
+        browser.Admit()
+        Dim folder As String = Path.Combine(Site.Folder, Setting("defaultrootpath"), "Staff Area", owner)
+        Directory.CreateDirectory(folder)
+        File.WriteAllText(Path.Combine(folder, "eilayout.ini"), "filelistoff=1")
+        Dim answer = browser.Get("eibody.aspx?eitp=eibody&eiptsi=" & WebUtility.UrlEncode("Staff Area/" & owner))
+        Assert.Equal(allowed, answer.StatusCode = HttpStatusCode.OK)
+        Assert.Equal(allowed, answer.Headers.Location Is Nothing)
+    End Sub
+
+    <Fact>
+    Public Sub AreaOptionsAreNotAppliedWithoutTheRightToChangeTheFolder()
+        Dim eiptsi As String = ContentFolder("Apply", "filelistoff=1")
+        Dim layout As String = Path.Combine(Site.Folder, Setting("defaultrootpath"), eiptsi, "eilayout.ini")
+        Dim address As String = "eibody.aspx?eitp=eibodyx&eiptsi=" & WebUtility.UrlEncode(eiptsi)
+        Dim browser As New Site()
+        browser.Get(address)
+        Dim before As String = File.ReadAllText(layout)
+        ' Windows' access check can't answer yes here.
+        browser.PostBack(address, New Dictionary(Of String, String) From {{"eibardiv4applybutton1", "Apply"}, {"textbox1", "http://example.org/"}})
+        Assert.Equal(before, File.ReadAllText(layout))
+    End Sub
+
+    <Fact>
+    Public Sub SkinFileWithoutTheBodyKeysLeavesTheSettingsRead()
+        Dim eiptsi As String = ContentFolder("Skinless")
+        File.WriteAllText(Path.Combine(Site.Folder, Setting("defaultrootpath"), eiptsi, "default.htm"), "<p>welcome</p>")
+        Site.WithSetting("eiskin.ini", "frametransparency", Nothing, Sub() Assert.Contains("/" & eiptsi & "/default.htm""", Body("eibody", eiptsi)))
+    End Sub
+
+    <Fact>
+    Public Sub NoContentTextLeavesOutTheOrderingPrefixWhateverTheOrderingChar()
+        Dim eiptsi As String = ContentFolder("2_Ordered", "filelistoff=1")
+        Dim text As String = Setting("nocontentpagepretext") & "Eibodytests > Ordered" & Setting("nocontentpageposttext")
+        Site.WithSetting("eisettings.ini", "orderingchar", "_", Sub() Assert.Contains(text, Body("eibody", eiptsi)))
+    End Sub
+
+    <Fact>
     Public Sub DefaultPageIsShownInTheBodyFrame()
         Dim eiptsi As String = ContentFolder("Default")
         File.WriteAllText(Path.Combine(Site.Folder, Setting("defaultrootpath"), eiptsi, "default.htm"), "<p>welcome</p>")

@@ -13,15 +13,9 @@ Public Class EidataTests
         File.WriteAllText(Path.Combine(folder, "data.csv"), "id,FName,LName" & vbLf & "7,Ann,Lee" & vbLf & "8,Bob,Ray" & vbLf)
     End Sub
 
-    ' The top page starts a new session; the frame it loads runs the licence and trial check in it.
-    Private Sub VisitEidefault()
-        browser.Get("eidefault.aspx")
-        browser.Get(Net.WebUtility.HtmlDecode(Text.RegularExpressions.Regex.Match(browser.LastPage, "id=""eiiframesf2""[^>]* src=""([^""]+)""").Groups(1).Value))
-    End Sub
-
     <Fact>
     Public Sub ListShowsEveryLineOfTheCsv()
-        VisitEidefault()
+        browser.Admit()
         Assert.Equal(HttpStatusCode.OK, browser.Get("eidata.aspx?eitp=eidata&eiptsi=datatest").StatusCode)
         Assert.Contains("7 Ann Lee", browser.LastPage)
         Assert.Contains("8 Bob Ray", browser.LastPage)
@@ -29,7 +23,7 @@ Public Class EidataTests
 
     <Fact>
     Public Sub GridLinksEachRowAndItsButtonGoesBackToTheList()
-        VisitEidefault()
+        browser.Admit()
         browser.Get("eidata.aspx?eitp=eidata&eiptsi=datatest&gridview=on")
         Assert.Contains("<a href=""eidefault.aspx?eiptsi=8"" target=""_blank"">8</a>", browser.LastPage)
         Assert.Contains("<a href=""eidefault.aspx?dispdir=true&amp;eiptsi=Ray"" target=""_blank"">Ray</a>", browser.LastPage)

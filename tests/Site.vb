@@ -40,6 +40,25 @@ Public Class Site
         If Not File.Exists(Path.Combine(Folder, "eisettings.ini")) Then [Get]("eibuild.aspx?eifullbuild=true")
     End Sub
 
+    ' The top page starts a new session; the frame it loads runs the licence and trial check in it.
+    Public Sub Admit()
+        EnsureBuilt()
+        [Get]("eidefault.aspx")
+        [Get](WebUtility.HtmlDecode(Regex.Match(LastPage, "id=""eiiframesf2""[^>]* src=""([^""]+)""").Groups(1).Value))
+    End Sub
+
+    ' Runs the steps with one line of a settings file in the site folder changed, or left out where value is Nothing.
+    Public Shared Sub WithSetting(ByVal ini As String, ByVal key As String, ByVal value As String, ByVal steps As Action)
+        Dim settings As String = Path.Combine(Folder, ini)
+        Dim saved As String() = File.ReadAllLines(settings)
+        File.WriteAllLines(settings, saved.Where(Function(line) Not line.StartsWith(key & "=")).Concat(If(value Is Nothing, {}, {key & "=" & value})))
+        Try
+            steps()
+        Finally
+            File.WriteAllLines(settings, saved)
+        End Try
+    End Sub
+
     ' A value that the site keeps under HKEY_LOCAL_MACHINE in Mono's registry folder (key names in lower case).
     ' Mono writes a changed key out a few seconds after the change, so this waits up to ten seconds for it.
     Public Shared Function RegistryValue(ByVal key As String, ByVal name As String, Optional ByVal expected As String = Nothing) As String
