@@ -32,10 +32,12 @@ Partial Class eithumbs
 			Else
 				'redirect here
 				redirect(eiimg)
+				Exit Sub
 			End If
 		Else
 			'redirect here
 			redirect(eiimg)
+			Exit Sub
 		End If
 
 		On Error Resume Next
@@ -47,7 +49,7 @@ Partial Class eithumbs
 			Dim eimg As Drawing.Image = Drawing.Image.FromFile(Server.MapPath(eiimg))
 
 			Dim newwidth As Short
-			If eimg.Width < eiheight Then
+			If eimg.Width < eiheight And eimg.Height < eiheight Then
 				eiheight = eimg.Height
 				newwidth = eimg.Width / (eimg.Height / eiheight)
 			Else

@@ -35,9 +35,8 @@ Public Class SmallPagesTests
         Assert.Equal("TYPED-SERIAL-1", Site.RegistryValue("SOFTWARE\EasyIntranet", "SerialNumber", "TYPED-SERIAL-1"))
     End Sub
 
-    <Fact>
-    Public Sub ThumbnailIsAJpegThatFitsTheAskedHeight()
-        ' A 320 by 200 bitmap, written by hand.
+    ' A 320 by 200 bitmap in the site folder, written by hand.
+    Private Shared Sub WriteBitmap(ByVal name As String)
         Dim width As Integer = 320, height As Integer = 200, row As Integer = width * 3
         Dim bitmap As New MemoryStream()
         Using w As New BinaryWriter(bitmap)
@@ -46,8 +45,12 @@ Public Class SmallPagesTests
             w.Write(0) : w.Write(row * height) : w.Write(2835) : w.Write(2835) : w.Write(0) : w.Write(0)
             w.Write(New Byte(row * height - 1) {})
         End Using
-        File.WriteAllBytes(Path.Combine(Site.Folder, "thumbtest.bmp"), bitmap.ToArray())
+        File.WriteAllBytes(Path.Combine(Site.Folder, name), bitmap.ToArray())
+    End Sub
 
+    <Fact>
+    Public Sub ThumbnailIsAJpegThatFitsTheAskedHeight()
+        WriteBitmap("thumbtest.bmp")
         Dim answer = New Site().Client.GetAsync("eithumbs.aspx?eiimg=thumbtest.bmp&eiimgtmbheight=160").Result
         Assert.Equal("image/jpeg", answer.Content.Headers.ContentType.MediaType)
         ' The frame's size from the JPEG's start-of-frame marker.
@@ -58,6 +61,15 @@ Public Class SmallPagesTests
         End While
         Assert.Equal(100, jpeg(at + 5) * 256 + jpeg(at + 6))
         Assert.Equal(160, jpeg(at + 7) * 256 + jpeg(at + 8))
+    End Sub
+
+    <Fact>
+    Public Sub ThumbnailWithoutAHeightShowsThePictureInAPage()
+        WriteBitmap("thumbpage.bmp")
+        Dim browser As New Site()
+        Dim answer = browser.Get("eithumbs.aspx?eiimg=thumbpage.bmp")
+        Assert.Equal("text/html", answer.Content.Headers.ContentType.MediaType)
+        Assert.Contains("src=""thumbpage.bmp""", browser.LastPage)
     End Sub
 
     <Fact>
