@@ -720,7 +720,7 @@ eibackendipcheckdone:
 
         Dim eicapitalisetemp As String = ""
 
-        For Each eisplititem As String In eistring1.Split(splitchar)
+        For Each eisplititem As String In eistring1.Split(New String() {splitchar}, StringSplitOptions.None)
 
             eistring1 = UCase(Left(eisplititem, 1)) & Mid(eisplititem, 2)
             eicapitalisetemp = eicapitalisetemp & eistring1 & splitchar

@@ -630,7 +630,9 @@ Public Class eidefault
             eitopmenutabson = "1"
             If UCase(eiheaderautosizetologoheight) = "1" Then
                 If My.Computer.FileSystem.FileExists(Server.MapPath(eilogoname)) = True Then
-                    eiheaderheight = System.Drawing.Image.FromFile(Server.MapPath(eilogoname)).PhysicalDimension.Height.ToString
+                    Dim eilogoimage As System.Drawing.Image = System.Drawing.Image.FromFile(Server.MapPath(eilogoname))
+                    eiheaderheight = eilogoimage.PhysicalDimension.Height.ToString
+                    eilogoimage.Dispose()
                 End If
             End If
 
@@ -847,7 +849,7 @@ Public Class eidefault
             Dim eireconstructedstring As String = ""
             For Each eiarrayval As String In eisidelabel1.Text.Split("/")
                 If eiarrayval.Contains(eiorderingchar) Then
-                    Dim eiarray1 = eiarrayval.Split("~")
+                    Dim eiarray1 = eiarrayval.Split(eiorderingchar)
                     eireconstructedstring = eireconstructedstring & eiarray1(1) & "/"
                 Else
                     eireconstructedstring = eireconstructedstring & eiarrayval & "/"
@@ -920,7 +922,7 @@ Public Class eidefault
         Dim eiexitval As String
         Dim eireconstructedstring As String = ""
 
-        For Each eiarrayval As String In eistring1.Split(splitchar)
+        For Each eiarrayval As String In eistring1.Split(New String() {splitchar}, StringSplitOptions.None)
             eistring1 = UCase(Left(eiarrayval, 1)) & Mid(eiarrayval, 2)
             eireconstructedstring = eireconstructedstring & eistring1 & splitchar
         Next
@@ -998,7 +1000,7 @@ Public Class eidefault
             Dim eireconstructedstring As String = ""
             For Each eiarrayval As String In item1.text.Split("/")
                 If eiarrayval.Contains(eiorderingchar) Then
-                    Dim eiarray1 = eiarrayval.Split("~")
+                    Dim eiarray1 = eiarrayval.Split(eiorderingchar)
                     eireconstructedstring = eireconstructedstring & eiarray1(1) & "/"
                 Else
                     eireconstructedstring = eireconstructedstring & eiarrayval & "/"
@@ -1451,7 +1453,7 @@ Public Class eidefault
                         Dim eigenericitem As New MenuItem(eiarrayval1)
                         Dim eidirectoryinfo As New DirectoryInfo(MapPath(eivirtpathtoselecteditem & "/" & eiarrayval1 & "/" & eimyname))
                         itemoptions(eidirectoryinfo, eigenericitem, Nothing)
-                        eimultilevelmenu1.Items.Add(eigenericitem)
+                        eimultilevelmenu1.Items.AddAt(eiarrayval, eigenericitem)
 
                     End If
 
@@ -1598,7 +1600,7 @@ Public Class eidefault
 
         For Each contents In contents1.GetFiles()
             eiselecteditem = contents1.Name
-            eifilename = contents.Name.Split(contents.Extension)
+            eifilename = New String() {Path.GetFileNameWithoutExtension(contents.Name)}
             Dim item2 As Object
             If eithispage = "EIDEFAULT.ASPX" Then
                 item2 = New MenuItem(eifilename(0))

@@ -68,6 +68,7 @@ Partial Public Class eiupdater
             End Using
         Catch ex As Exception
             My.Computer.FileSystem.WriteAllText(MapPath(("updaterdl.log")), ex.Message, False)
+            Throw
 
         End Try
 

@@ -1093,7 +1093,7 @@ Partial Public Class eisearch
     End Function
     Public Function eicapitalise(eistring1 As String, splitchar As String) As String
         Dim eistring3 As String = ""
-        For Each eistring2 As String In eistring1.Split(splitchar)
+        For Each eistring2 As String In eistring1.Split(New String() {splitchar}, StringSplitOptions.None)
             eistring1 = UCase(Left(eistring2, 1)) & Mid(eistring2, 2)
             eistring3 = eistring3 + eistring1 + splitchar
         Next

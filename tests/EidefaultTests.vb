@@ -99,6 +99,24 @@ Public Class EidefaultTests
         Assert.Equal("read me", browser.Client.GetStringAsync(answer.Headers.Location.OriginalString).Result)
     End Sub
 
+    <Fact>
+    Public Sub FileWithAPercentSignInItsNameRedirectsToTheFile()
+        Dim browser As New Site()
+        browser.EnsureBuilt()
+        Dim root As String = Content("6~Docs", "50%.txt")
+        Dim answer = browser.Get("eidefault.aspx?eiptsi=" & WebUtility.UrlEncode("6~Docs/50%.txt"))
+        Assert.Equal("/" & root & "6~Docs/50%.txt", answer.Headers.Location.OriginalString)
+    End Sub
+
+    <Fact>
+    Public Sub SideLabelLeavesOutTheOrderingPrefixWhateverTheOrderingChar()
+        Dim browser As New Site()
+        browser.EnsureBuilt()
+        Content("5_Ordered")
+        Site.WithSetting("eisettings.ini", "orderingchar", "_", Sub() browser.Get("eidefault.aspx?eitp=eiside&eiptsi=5_Ordered"))
+        Assert.Contains("target=""eilowerbodyframe1"">Ordered</a>", browser.LastPage)
+    End Sub
+
     <Theory>
     <InlineData("eidefault", "..x")>
     <InlineData("eilower", "x/.y")>
