@@ -487,6 +487,7 @@ Partial Public Class eisearch
         eisearchvalue1f.Text = Trim(eisearchvalue1f.Text)
         eisearchvalue1f.Text = eisearchvalue1f.Text.Replace("""", "")
         eisearchvalue1f.Text = eisearchvalue1f.Text.Replace("'", "''")
+        eisearchvalue1f.Text = eisearchvalue1f.Text.Replace("(", "").Replace(")", "")
         Dim eisearchvaluearray() As String = eisearchvalue1f.Text.Split(" ")
         eisearchvalue1f.Text = eisearchvalue1f.Text.Replace("""", "  ")
         eisearchvalue1f.Text = eisearchvalue1f.Text.Replace("  ", " ")
@@ -599,7 +600,7 @@ Partial Public Class eisearch
             eisearchresultsdiv1label2.Text = Server.HtmlEncode(ex.Message)
             eisearchresultslistdropdown6.Items.Add("1")
         End Try
-        eitotalpages = Fix(rCount / eisearchresultslistdropdown1.SelectedValue)
+        eitotalpages = Fix((rCount - 1) / eisearchresultslistdropdown1.SelectedValue)
         For i As Integer = 1 To eitotalpages + 1
             eisearchresultslistdropdown6.Items.Add(i)
         Next
@@ -1158,8 +1159,10 @@ Partial Public Class eisearch
             End If
 
         End If
+        On Error Resume Next
         eifilelistbackcolour1 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour1"))
         eifilelistbackcolour2 = eisettingval(Array.BinarySearch(eisettingvar, "filelistbackcolour2"))
+        On Error GoTo 0
         If My.Computer.FileSystem.FileExists(MapPath(".") + "\eisettings.ini") = True Then
             eisettings = IO.File.ReadAllLines(MapPath(".") + "\eisettings.ini")
 

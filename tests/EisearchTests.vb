@@ -15,4 +15,13 @@ Public Class EisearchTests
         Assert.Contains("GetAccessControl", browser.LastPage)
         Assert.Contains("eisearch.caniaccessfile", browser.LastPage)
     End Sub
+
+    <Fact>
+    Public Sub SkinFileWithoutTheListColoursLeavesTheSettingsRead()
+        Dim browser As New Site()
+        browser.EnsureBuilt()
+        Directory.CreateDirectory(Path.Combine(Site.Folder, "Intranet_Content", "a~Home"))
+        Site.WithSetting("eiskin.ini", "filelistbackcolour1", Nothing, Sub() browser.Get("eisearch.aspx"))
+        Assert.Contains("eisearch.caniaccessfile", browser.LastPage)
+    End Sub
 End Class
