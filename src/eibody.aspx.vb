@@ -1613,7 +1613,7 @@ eieditipcheckdone:
             eisettings = IO.File.ReadAllLines(MapPath(".") & "\eiskin.ini")
             Array.Sort(eisettings)
 
-            If Not UBound(eisettings) = 0 Then
+            If Not UBound(eisettings) = -1 Then
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))
 

@@ -279,8 +279,8 @@ Partial Class eibuild
             rootcatalogname = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name & "Cat"
             exampleInclusionScope.Alias = rootcatalogname & "RootScope"
 
-            If eibuildaddintranetcatalog.Text.Contains(" - Ok") = False Then
-                eibuildaddintranetcatalog.Text = eibuildaddintranetcatalog.Text + " - Ok"
+            If eibuildaddothercatalog.Text.Contains(" - Ok") = False Then
+                eibuildaddothercatalog.Text = eibuildaddothercatalog.Text + " - Ok"
             End If
 
             exampleIndexServer.Start()
@@ -352,7 +352,7 @@ Partial Class eibuild
                         eibuilshowcatalogsLabel1.Text = "Indexed Locations: "
                     End If
                 Catch ex As Exception
-
+                    eibuilshowcatalogsLabel1.Text = "Failed - " & ex.Message
                 End Try
             End If
         Catch ex As Exception

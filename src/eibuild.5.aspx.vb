@@ -23,21 +23,22 @@ Partial Public Class eibuild
         ' skips the statement. So a missing key leaves the variable and its text box as they were,
         ' and the default test that follows takes over. With this line removed, or replaced by
         ' Try/Catch around the method, the first absent key would end the method. It also hides
-        ' failed reads, copies and writes, so the method returns normally either way.
+        ' failed copies; a failed read or write of a settings file ends the method with its error
+        ' (label 90), so a file that could not be read is not rewritten with defaults.
         On Error Resume Next
 
         If My.Computer.FileSystem.FileExists(Server.MapPath("eisettings.ini")) = False Then
-            ' Two lines are needed here: the parse below skips a file whose last index is 0, so a
-            ' one-line seed would never be read. Neither seed line is a real key, so every setting
-            ' below gets its default, and the rewrite drops both seed lines.
+            ' Neither seed line is a real key, so every setting below gets its default, and the
+            ' rewrite drops both seed lines.
             File.WriteAllText(Server.MapPath("eisettings.ini"), "1and1=2" + vbCrLf + "2and2=4")
         End If
 
         If My.Computer.FileSystem.FileExists(MapPath(".") + "\eisettings.ini") Then
 
-            ' If this read fails, eisettings keeps the lines it held before, and those are parsed
-            ' instead.
+            ' If this read fails, the files are left as they are and the error goes to the caller.
+            Err.Clear()
             eisettings = System.IO.File.ReadAllLines(MapPath(".") + "\eisettings.ini")
+            If Err.Number <> 0 Then GoTo 90
             ' The lookups below are binary searches, so the keys must be in order. Each line
             ' starts with its key, so sorting the whole lines puts the keys in eisettingvar in
             ' sorted order as well. Keys are matched exactly, case and spaces included.
@@ -45,10 +46,9 @@ Partial Public Class eibuild
             ' back to its default.
             Array.Sort(eisettings)
 
-            ' An empty file gives -1 here and is parsed into empty arrays, so every lookup misses
-            ' and all defaults apply. A file of exactly one line gives 0 and is not parsed at all;
-            ' the arrays then still hold what they held before this point.
-            If UBound(eisettings) <> 0 Then
+            ' An empty file gives -1 here and is not parsed at all; the arrays then still hold
+            ' what they held before this point.
+            If UBound(eisettings) <> -1 Then
 
                 ' ReDim without Preserve clears both arrays. The two arrays share indices, so
                 ' eisettingval(i) is the value for key eisettingvar(i).
@@ -308,11 +308,12 @@ Partial Public Class eibuild
         eiwritefilecontents = eiwritefilecontents + vbCrLf
 
         ' The general file is written before the other two are checked, because a missing one of
-        ' those is created as a copy of this file. The completed file has many lines, so a copy
-        ' passes the one-line check. None of its keys are skin or gradient keys, so every setting
-        ' in the copy starts at its default, and the copied general lines are dropped when that
-        ' file is rewritten.
+        ' those is created as a copy of this file. None of its keys are skin or gradient keys, so
+        ' every setting in the copy starts at its default, and the copied general lines are dropped
+        ' when that file is rewritten.
+        Err.Clear()
         File.WriteAllText(Server.MapPath("eisettings.ini"), eiwritefilecontents)
+        If Err.Number <> 0 Then GoTo 90
 
 
         ' CopyFile fails when the target already exists, so the copy runs only when the skin file
@@ -325,12 +326,14 @@ Partial Public Class eibuild
 
             ' Same parse as for eisettings.ini; from here on eisettings and both arrays describe
             ' eiskin.ini.
+            Err.Clear()
             eisettings = System.IO.File.ReadAllLines(MapPath(".") + "\eiskin.ini")
+            If Err.Number <> 0 Then GoTo 90
             Array.Sort(eisettings)
 
-            ' If eiskin.ini has exactly one line, the arrays still hold the general settings
+            ' If eiskin.ini is empty, the arrays still hold the general settings
             ' parsed above. None of those keys match the skin keys below, so every lookup misses.
-            If UBound(eisettings) <> 0 Then
+            If UBound(eisettings) <> -1 Then
 
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))
@@ -673,7 +676,9 @@ Partial Public Class eibuild
         If eitopmenutabsforecolour = "" Then eitopmenutabsforecolour = "black"
         eiwritefilecontents = eiwritefilecontents + "topmenutabsforecolour=" + eitopmenutabsforecolour + vbCrLf
 
+        Err.Clear()
         File.WriteAllText(Server.MapPath("eiskin.ini"), eiwritefilecontents)
+        If Err.Number <> 0 Then GoTo 90
 
 
         ' The seed is the general file, not the skin file. Neither holds any gradient key, so all
@@ -684,12 +689,14 @@ Partial Public Class eibuild
 
         If My.Computer.FileSystem.FileExists(MapPath(".") + "\eigradients.ini") Then
 
+            Err.Clear()
             eisettings = System.IO.File.ReadAllLines(MapPath(".") + "\eigradients.ini")
+            If Err.Number <> 0 Then GoTo 90
             Array.Sort(eisettings)
 
-            ' If eigradients.ini has exactly one line, the arrays still hold the skin settings
+            ' If eigradients.ini is empty, the arrays still hold the skin settings
             ' parsed above. None of those keys match the gradient keys below.
-            If UBound(eisettings) <> 0 Then
+            If UBound(eisettings) <> -1 Then
 
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))
@@ -858,12 +865,19 @@ Partial Public Class eibuild
         If eibg6imagename = "" Then eibg6imagename = "images/bg6.png"
         eiwritefilecontents = eiwritefilecontents + "bg6imagename=" + eibg6imagename + vbCrLf
 
+        Err.Clear()
         File.WriteAllText(Server.MapPath("eigradients.ini"), eiwritefilecontents)
+        If Err.Number <> 0 Then GoTo 90
 
 
         ' Restores normal error handling. Nothing runs after it in this method, so errors from any
-        ' line above have already been passed over.
+        ' line above other than a failed read or write have already been passed over.
         On Error GoTo 0
+        Exit Sub
+90:
+        Dim eifileerror As Exception = Err.GetException()
+        On Error GoTo 0
+        Throw eifileerror
 
     End Sub
 End Class

@@ -52,9 +52,9 @@ Partial Public Class eibuild
         ' line break before the next statement, so keep that line break if the text is edited.
         eiwritefilecontents = eiwritefilecontents & "x = '" & Chr(34) & "'" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "origString = document.getElementById('eisearchvalue2').value;  " & vbNewLine
-        ' The pattern has no g flag, so only the first double quote is removed. Example: a"b"c
-        ' becomes ab"c, and wrapped in quotes it is "ab"c".
-        eiwritefilecontents = eiwritefilecontents & "newString = origString.replace(/" & Chr(34) & "/,'');" & vbNewLine
+        ' The g flag removes every double quote. Example: a"b"c becomes abc, and wrapped in quotes
+        ' it is "abc".
+        eiwritefilecontents = eiwritefilecontents & "newString = origString.replace(/" & Chr(34) & "/g,'');" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "x += newString;" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "x += '" & Chr(34) & "';" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "document.getElementById('eisearchvalue1').value = x;" & vbNewLine
@@ -92,7 +92,7 @@ Partial Public Class eibuild
         eiwritefilecontents = eiwritefilecontents & "if (document.getElementById('eisearchvalue2') != null) {" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "x = '" & Chr(34) & "'" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "origString = document.getElementById('eisearchvalue2').value;  " & vbNewLine
-        eiwritefilecontents = eiwritefilecontents & "newString = origString.replace(/" & Chr(34) & "/,'');" & vbNewLine
+        eiwritefilecontents = eiwritefilecontents & "newString = origString.replace(/" & Chr(34) & "/g,'');" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "x += newString;" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "x += '" & Chr(34) & "';" & vbNewLine
         eiwritefilecontents = eiwritefilecontents & "document.getElementById('eisearchvalue1').value = x;" & vbNewLine
@@ -300,7 +300,9 @@ Partial Public Class eibuild
             If My.Computer.FileSystem.FileExists(Server.MapPath(eilogoname)) Then
                 ' For bitmap formats PhysicalDimension.Height is the logo height in pixels. It
                 ' replaces the configured header height before the logo offset is added.
-                eiheaderheight = System.Drawing.Image.FromFile(Server.MapPath(eilogoname)).PhysicalDimension.Height.ToString()
+                Dim eilogoimage As System.Drawing.Image = System.Drawing.Image.FromFile(Server.MapPath(eilogoname))
+                eiheaderheight = eilogoimage.PhysicalDimension.Height.ToString()
+                eilogoimage.Dispose()
             End If
         End If
         ' From here on the header height includes the logo's offset from the top. Example: a 60px
@@ -741,6 +743,7 @@ Partial Public Class eibuild
         imageBackg0.Save(eiasffolder & "/" & eibg0imagename, Imaging.ImageFormat.Png)
         imageBackg0.Dispose()
         g0.Dispose()
+        bGradient0.Dispose()
 
         Dim eitabcolour0 As Color
         eitabcolour0 = ColorTranslator.FromHtml(eitabcolour)
@@ -783,6 +786,7 @@ Partial Public Class eibuild
         imageBackg2.Save(eiasffolder & "/" & eibg2imagename, Imaging.ImageFormat.Png)
         imageBackg2.Dispose()
         g2.Dispose()
+        bGradient2.Dispose()
 
 
         pPointEnd = New System.Drawing.Point(0, eibg3imageheight)
@@ -800,6 +804,7 @@ Partial Public Class eibuild
         imageBackg3.Save(eiasffolder & "/" & eibg3imagename, Imaging.ImageFormat.Png)
         imageBackg3.Dispose()
         g3.Dispose()
+        bGradient3.Dispose()
 
 
         pPointEnd = New System.Drawing.Point(0, eibg4imageheight)
@@ -817,6 +822,7 @@ Partial Public Class eibuild
         imageBackg4.Save(eiasffolder & "/" & eibg4imagename, Imaging.ImageFormat.Png)
         imageBackg4.Dispose()
         g4.Dispose()
+        bGradient4.Dispose()
 
         pPointEnd = New System.Drawing.Point(0, eibg5imageheight)
         Dim pPointcolor5_1 As System.Drawing.Color
@@ -833,6 +839,7 @@ Partial Public Class eibuild
         imageBackg5.Save(eiasffolder & "/" & eibg5imagename, Imaging.ImageFormat.Png)
         imageBackg5.Dispose()
         g5.Dispose()
+        bGradient5.Dispose()
 
         pPointEnd = New System.Drawing.Point(0, eibg6imageheight)
         Dim pPointcolor6_1 As System.Drawing.Color
@@ -849,18 +856,22 @@ Partial Public Class eibuild
         imageBackg6.Save(eiasffolder & "/" & eibg6imagename, Imaging.ImageFormat.Png)
         imageBackg6.Dispose()
         g6.Dispose()
+        bGradient6.Dispose()
 
-        ' This saves to the same path as the earlier eibg1 image, so the file left on disk is
-        ' whichever was saved last.
+        ' This saves to the same path as the earlier eibg1 image, so it draws the same tab-coloured
+        ' bottom row.
         pPointEnd = New System.Drawing.Point(0, eibg1imageheight)
         Dim imageBackg6body As Bitmap
         Dim g6body As Graphics
         imageBackg6body = New Bitmap(1, eibg1imageheight)
         g6body = Graphics.FromImage(imageBackg6body)
         g6body.FillRectangle(bGradient1, 0, 0, 1, eibg1imageheight)
+        g6body.DrawLine(bticks0, 0, eibg1imageheight - 1, 0, eibg1imageheight)
         imageBackg6body.Save(eiasffolder & "/" & eibg1imagename, Imaging.ImageFormat.Png)
         imageBackg6body.Dispose()
         g6body.Dispose()
+        bGradient1.Dispose()
+        bticks0.Dispose()
 
         ' Checking for the mark first keeps repeated builds from appending " - Ok" again and
         ' again.

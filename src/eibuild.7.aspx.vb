@@ -236,13 +236,12 @@ Partial Public Class eibuild
     End Function
     ''' <summary>
     ''' Capitalises the first letter of each piece and appends splitchar after every piece,
-    ''' including the last, e.g. ("a/b", "/") gives "A/B/". Only the first character of splitchar is
-    ''' used to split.
+    ''' including the last, e.g. ("a/b", "/") gives "A/B/".
     ''' </summary>
     Public Function eicapitalise(ByVal eistring1 As String, ByVal splitchar As String) As String
         Dim splitstr As String
         Dim myreturnstr_eicapitalise As String = ""
-        For Each splitstr In eistring1.Split(CChar(splitchar))
+        For Each splitstr In eistring1.Split(New String() {splitchar}, StringSplitOptions.None)
             eistring1 = UCase(Left(splitstr, 1)) & Mid(splitstr, 2)
             myreturnstr_eicapitalise = myreturnstr_eicapitalise & eistring1 & splitchar
         Next
@@ -285,15 +284,15 @@ Partial Public Class eibuild
     End Function
     Private Sub readsettingsfiles()
         If Not My.Computer.FileSystem.FileExists(Server.MapPath("eisettings.ini")) Then
-            ' Creates a default two-line settings file when none exists.
-            System.IO.File.WriteAllText(Server.MapPath("eisettings.ini"), "1and1=2" & vbCrLf & "2and2=4")
+            ' Writes the settings files with their defaults when none exists.
+            eierrorchecksettingsfiles()
         End If
         If My.Computer.FileSystem.FileExists(MapPath(".") & "\" & "eisettings.ini") Then
             Dim eistempsettingval() As String
             eisettings = System.IO.File.ReadAllLines((MapPath(".") & "\" & "eisettings.ini"))
             Array.Sort(eisettings)
-            ' A file with exactly one line leaves eisettingvar and eisettingval unassigned.
-            If UBound(eisettings) <> 0 Then
+            ' An empty file leaves eisettingvar and eisettingval unassigned.
+            If UBound(eisettings) <> -1 Then
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))
                 For x As Integer = LBound(eisettings) To UBound(eisettings)

@@ -445,7 +445,7 @@ Public Class eidefault
             eisettings = File.ReadAllLines(MapPath(".") & "\eiskin.ini")
             Array.Sort(eisettings)
 
-            If UBound(eisettings) <> 0 Then
+            If UBound(eisettings) <> -1 Then
 
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))

@@ -1137,7 +1137,7 @@ Partial Public Class eisearch
             eisettings = IO.File.ReadAllLines(MapPath(".") + "\eiskin.ini")
 
             Array.Sort(eisettings)
-            If UBound(eisettings) <> 0 Then
+            If UBound(eisettings) <> -1 Then
                 ReDim eisettingvar(UBound(eisettings))
                 ReDim eisettingval(UBound(eisettings))
 
