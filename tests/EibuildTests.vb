@@ -104,17 +104,13 @@ Public Class EibuildTests
     Public Sub BuildKeepsTheOneSettingOfAOneLineFile()
         Dim browser As New Site()
         browser.EnsureBuilt()
-        Dim gradients As String = Path.Combine(Site.Folder, "eigradients.ini")
-        Dim saved As String = File.ReadAllText(gradients)
         browser.Get(Admin)
-        File.WriteAllText(gradients, "bg2colour1=#00ff00")
-        Try
-            browser.PostBack(Admin, New Dictionary(Of String, String) From {{"eibuildbuild", "Build"}})
-            Assert.Equal("#00ff00", Setting("eigradients.ini", "bg2colour1"))
-            Assert.Equal("images/bg2.png", Setting("eigradients.ini", "bg2imagename"))
-        Finally
-            File.WriteAllText(gradients, saved)
-        End Try
+        Site.WithFile("eigradients.ini", "bg2colour1=#00ff00",
+            Sub()
+                browser.PostBack(Admin, New Dictionary(Of String, String) From {{"eibuildbuild", "Build"}})
+                Assert.Equal("#00ff00", Setting("eigradients.ini", "bg2colour1"))
+                Assert.Equal("images/bg2.png", Setting("eigradients.ini", "bg2imagename"))
+            End Sub)
     End Sub
 
     <Fact>
@@ -202,16 +198,12 @@ Public Class EibuildTests
     Public Sub LockDownWithTheSettingsFileGoneWritesTheDefaultsFirst()
         Dim browser As New Site()
         browser.EnsureBuilt()
-        Dim settings As String = Path.Combine(Site.Folder, "eisettings.ini")
-        Dim saved As String = File.ReadAllText(settings)
         browser.Get(Admin)
-        File.Delete(settings)
-        Try
-            browser.PostBack(Admin, New Dictionary(Of String, String) From {{"eibuildlockdownntfsandcopytemplate", "Lock"}})
-            Assert.Equal("Intranet_Content/", Setting("eisettings.ini", "defaultrootpath"))
-            Assert.DoesNotContain("Index was outside", Label(browser, "eibuildupdatepanel1Label1"))
-        Finally
-            File.WriteAllText(settings, saved)
-        End Try
+        Site.WithFile("eisettings.ini", Nothing,
+            Sub()
+                browser.PostBack(Admin, New Dictionary(Of String, String) From {{"eibuildlockdownntfsandcopytemplate", "Lock"}})
+                Assert.Equal("Intranet_Content/", Setting("eisettings.ini", "defaultrootpath"))
+                Assert.DoesNotContain("Index was outside", Label(browser, "eibuildupdatepanel1Label1"))
+            End Sub)
     End Sub
 End Class

@@ -47,16 +47,22 @@ Public Class Site
         [Get](WebUtility.HtmlDecode(Regex.Match(LastPage, "id=""eiiframesf2""[^>]* src=""([^""]+)""").Groups(1).Value))
     End Sub
 
-    ' Runs the steps with one line of a settings file in the site folder changed, or left out where value is Nothing.
-    Public Shared Sub WithSetting(ByVal ini As String, ByVal key As String, ByVal value As String, ByVal steps As Action)
-        Dim settings As String = Path.Combine(Folder, ini)
-        Dim saved As String() = File.ReadAllLines(settings)
-        File.WriteAllLines(settings, saved.Where(Function(line) Not line.StartsWith(key & "=")).Concat(If(value Is Nothing, {}, {key & "=" & value})))
+    ' Runs the steps with a file of the site folder holding the given text, or gone where text is Nothing, then puts it back.
+    Public Shared Sub WithFile(ByVal name As String, ByVal text As String, ByVal steps As Action)
+        Dim changed As String = Path.Combine(Folder, name)
+        Dim saved As String = File.ReadAllText(changed)
+        If text Is Nothing Then File.Delete(changed) Else File.WriteAllText(changed, text)
         Try
             steps()
         Finally
-            File.WriteAllLines(settings, saved)
+            File.WriteAllText(changed, saved)
         End Try
+    End Sub
+
+    ' Runs the steps with one line of a settings file in the site folder changed, or left out where value is Nothing.
+    Public Shared Sub WithSetting(ByVal ini As String, ByVal key As String, ByVal value As String, ByVal steps As Action)
+        Dim lines = File.ReadAllLines(Path.Combine(Folder, ini)).Where(Function(line) Not line.StartsWith(key & "=")).Concat(If(value Is Nothing, {}, {key & "=" & value}))
+        WithFile(ini, String.Join(vbCrLf, lines), steps)
     End Sub
 
     ' A value that the site keeps under HKEY_LOCAL_MACHINE in Mono's registry folder (key names in lower case).
