@@ -41,14 +41,7 @@ Public Class EidefaultTests
         Dim browser As New Site()
         browser.EnsureBuilt()
         Content("3~Reports")
-        Dim settings As String = Path.Combine(Site.Folder, "eisettings.ini")
-        Dim saved As String = File.ReadAllText(settings)
-        File.WriteAllText(settings, saved.Replace("dontshowsecureitems=0", "dontshowsecureitems=" & dontshowsecureitems))
-        Try
-            Assert.Equal(HttpStatusCode.OK, browser.Get("eidefault.aspx").StatusCode)
-        Finally
-            File.WriteAllText(settings, saved)
-        End Try
+        Site.WithSetting("eisettings.ini", "dontshowsecureitems", dontshowsecureitems, Sub() Assert.Equal(HttpStatusCode.OK, browser.Get("eidefault.aspx").StatusCode))
         Assert.Matches("<title>\s*Welcome to the Company Intranet\s*</title>", browser.LastPage)
         Assert.Contains("<img id='eilogo1' src='images/easyintranet.bmp'", browser.LastPage)
         Assert.Matches("<iframe id=""eiiframesf2"" name=""eiiframesf2""[^>]* src=""eidefault.aspx\?eitp=eilower&amp;eiptsi=A%7EHome""", browser.LastPage)
