@@ -6,7 +6,7 @@ Partial Class eibuild
     Inherits System.Web.UI.Page
 
     ''' <summary>
-    ''' Each field is filled with the control in build.aspx that has the same ID, so a field and its
+    ''' Each field is filled with the control in eibuild.aspx that has the same ID, so a field and its
     ''' control must be renamed together or the field stays Nothing. WithEvents is what lets handler
     ''' methods use Handles clauses on these fields, and removing it breaks every such clause.
     ''' </summary>
