@@ -161,9 +161,9 @@ Partial Class eibuild
         Try
             Dim enablingIndexServer As New AdminIndexServerClass
             enablingIndexServer.EnableCI(True)
-            Dim exampleIndexServer As AdminIndexServer = New AdminIndexServer
-            exampleIndexServer.Stop()
-            exampleIndexServer.Start()
+            Dim indexserver As AdminIndexServer = New AdminIndexServer
+            indexserver.Stop()
+            indexserver.Start()
             If eirestartindexingservice.Text.Contains(" - Ok") = False Then
                 eirestartindexingservice.Text = eirestartindexingservice.Text + " - Ok"
             End If
@@ -193,36 +193,33 @@ Partial Class eibuild
         eivirtpathtorootitem = eivirtpath & eidefaultrootpath
         eirealpathtoroot = Server.MapPath(eivirtpathtorootitem)
 
-        Dim exampleIndexServer As New AdminIndexServer
+        Dim indexserver As New AdminIndexServer
         catalogname = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name & "Cat"
         ' Assign the realpath variable.
         realpath = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Parent.FullName & "\" & catalogname
 
         Try
             'Start the CI service.
-            exampleIndexServer.Start()
+            indexserver.Start()
 
-            exampleIndexServer.AddCatalog(catalogname, realpath)
-            exampleIndexServer.Stop()
+            indexserver.AddCatalog(catalogname, realpath)
+            indexserver.Stop()
 
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "FilterFilesWithUnknownExtensions", 1, Microsoft.Win32.RegistryValueKind.DWord)
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "MaxCharacterization", 180, Microsoft.Win32.RegistryValueKind.DWord)
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "GenerateCharacterization", 1, Microsoft.Win32.RegistryValueKind.DWord)
-            exampleIndexServer.Start()
+            indexserver.Start()
 
-            Dim exampleCatalog As CatAdm = exampleIndexServer.GetCatalogByName(catalogname)
-            'Get a ScopeAdm object over the current ExampleCatalog's true,
-            ' inheritable scope.
-            Dim exampleInclusionScope As New ScopeAdm
-
-            exampleInclusionScope = exampleCatalog.AddScope(eirealpathtoroot, False)
-            exampleInclusionScope.Alias = catalogname & "RootScope"
+            Dim catalogadm As CatAdm = indexserver.GetCatalogByName(catalogname)
+            ' Adds the content root to the catalog as an inclusion (not excluded) scope.
+            Dim inclusionscope As ScopeAdm = catalogadm.AddScope(eirealpathtoroot, False)
+            inclusionscope.Alias = catalogname & "RootScope"
 
             If eibuildaddintranetcatalog.Text.Contains(" - Ok") = False Then
                 eibuildaddintranetcatalog.Text = eibuildaddintranetcatalog.Text + " - Ok"
             End If
 
-            exampleIndexServer.Start()
+            indexserver.Start()
             If eiradiobuttonlist1.Visible Then
                 eiradiobuttonlist1.Items.Clear()
                 Dim catalog As String
@@ -234,7 +231,7 @@ Partial Class eibuild
         Catch ex As Exception
             eibuildupdatepanel3Label1.Text = "Failed - " & ex.Message
         End Try
-        exampleIndexServer.Start()
+        indexserver.Start()
     End Sub
     Protected Sub eibuildaddothercatalog_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles eibuildaddothercatalog.Click
         If friendlytextbox.Text.Length < 2 Then
@@ -252,38 +249,35 @@ Partial Class eibuild
         eivirtpathtorootitem = eivirtpath & eidefaultrootpath
         eirealpathtoroot = Server.MapPath(eivirtpathtorootitem)
 
-        Dim exampleIndexServer As New AdminIndexServer
+        Dim indexserver As New AdminIndexServer
         catalogname = friendlytextbox.Text
 
         realpath = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Parent.FullName & "\" & catalogname
 
         Try
             'Start the CI service.
-            exampleIndexServer.Start()
+            indexserver.Start()
 
-            exampleIndexServer.AddCatalog(catalogname, realpath)
-            exampleIndexServer.Stop()
+            indexserver.AddCatalog(catalogname, realpath)
+            indexserver.Stop()
 
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "FilterFilesWithUnknownExtensions", 1, Microsoft.Win32.RegistryValueKind.DWord)
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "MaxCharacterization", 180, Microsoft.Win32.RegistryValueKind.DWord)
             My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & catalogname, "GenerateCharacterization", 1, Microsoft.Win32.RegistryValueKind.DWord)
-            exampleIndexServer.Start()
+            indexserver.Start()
 
-            Dim exampleCatalog As CatAdm = exampleIndexServer.GetCatalogByName(catalogname)
-            'Get a ScopeAdm object over the current ExampleCatalog's true,
-            ' inheritable scope.
-            Dim exampleInclusionScope As New ScopeAdm
-
-            exampleInclusionScope = exampleCatalog.AddScope(networksharetextbox.Text, False, usertextbox.Text, passwordtextbox.Text)
+            Dim catalogadm As CatAdm = indexserver.GetCatalogByName(catalogname)
+            ' Adds the network share to the catalog as an inclusion (not excluded) scope.
+            Dim inclusionscope As ScopeAdm = catalogadm.AddScope(networksharetextbox.Text, False, usertextbox.Text, passwordtextbox.Text)
             Dim rootcatalogname As String
             rootcatalogname = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name & "Cat"
-            exampleInclusionScope.Alias = rootcatalogname & "RootScope"
+            inclusionscope.Alias = rootcatalogname & "RootScope"
 
             If eibuildaddothercatalog.Text.Contains(" - Ok") = False Then
                 eibuildaddothercatalog.Text = eibuildaddothercatalog.Text + " - Ok"
             End If
 
-            exampleIndexServer.Start()
+            indexserver.Start()
             If eiradiobuttonlist1.Visible Then
                 eiradiobuttonlist1.Items.Clear()
                 Dim catalog As String
@@ -296,17 +290,17 @@ Partial Class eibuild
         Catch ex As Exception
             message1.Text = "Failed - " & ex.Message
         End Try
-        exampleIndexServer.Start()
+        indexserver.Start()
     End Sub
     Protected Sub eiradiobuttonlist1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles eiradiobuttonlist1.SelectedIndexChanged
         eibuilremovecatalogbutton1.Visible = True
     End Sub
     Protected Sub eibuilremovecatalogbutton1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles eibuilremovecatalogbutton1.Click
-        Dim exampleIndexServer As New AdminIndexServer
+        Dim indexserver As New AdminIndexServer
         Try
-            exampleIndexServer.Stop()
+            indexserver.Stop()
             My.Computer.Registry.LocalMachine.DeleteSubKeyTree("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eiradiobuttonlist1.SelectedValue)
-            exampleIndexServer.Start()
+            indexserver.Start()
             eiradiobuttonlist1.Items.Clear()
             Dim catalog As String
             For Each catalog In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\").GetSubKeyNames
@@ -316,11 +310,11 @@ Partial Class eibuild
         Catch ex As Exception
             eibuildupdatepanel3Label1.Text = "Failed - " & ex.Message
         End Try
-        exampleIndexServer.Start()
+        indexserver.Start()
         eibuilremovecatalogbutton1.Visible = False
     End Sub
     Protected Sub eibuilshowcatalogs_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles eibuilshowcatalogs.Click
-        Dim exampleIndexServer As New AdminIndexServer
+        Dim indexserver As New AdminIndexServer
         Try
             If eibuilshowcatalogsLabel1.Visible = True Then
                 eibuilshowcatalogsLabel1.Visible = False
@@ -337,10 +331,10 @@ Partial Class eibuild
                     catalogname = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name & "Cat"
                     Dim catalog As String
                     For Each catalog In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\").GetSubKeyNames
-                        Dim exampleCatalog As CatAdm = exampleIndexServer.GetCatalogByName(catalog)
+                        Dim catalogadm As CatAdm = indexserver.GetCatalogByName(catalog)
                         Dim rootscope As String = ""
                         Try
-                            rootscope = exampleCatalog.GetScopeByAlias(catalogname & "RootScope").ToString
+                            rootscope = catalogadm.GetScopeByAlias(catalogname & "RootScope").ToString
                         Catch
                         End Try
                         If rootscope <> "" Then eiradiobuttonlist1.Items.Add(catalog)
@@ -356,7 +350,7 @@ Partial Class eibuild
                 End Try
             End If
         Catch ex As Exception
-            exampleIndexServer.Start()
+            indexserver.Start()
         End Try
     End Sub
 End Class
