@@ -184,8 +184,7 @@ Partial Public Class eibuild
                     If UCase(dr.Name) = UCase(s) Then
                         addNTFSforsecureareasfn(dr, s)
                         If eibuildupdatepanel1Label1.Text <> "" Then
-                            Dim ex As New Exception(eibuildupdatepanel1Label1.Text)
-                            Throw ex
+                            Throw New Exception(eibuildupdatepanel1Label1.Text)
                         End If
                     End If
                 Next
