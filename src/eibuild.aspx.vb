@@ -170,19 +170,19 @@ Partial Public Class eibuild
     Protected Sub eibuildlockdownntfsandcopytemplateClk()
         Try
             readsettingsfiles()
-            Dim s As String = ""
+            Dim areaname As String = ""
 
             eivirtpathtorootitem = eivirtpath & eidefaultrootpath
             eirealpathtoroot = Server.MapPath(eivirtpathtorootitem)
             eibuildupdatepanel1Label1.Text = ""
-            For Each s In eisecureareasbyloginname
+            For Each areaname In eisecureareasbyloginname
                 Dim di As New IO.DirectoryInfo(eirealpathtoroot)
                 Dim aryDi As IO.DirectoryInfo() = di.GetDirectories
                 Dim dr As IO.DirectoryInfo
 
                 For Each dr In aryDi
-                    If UCase(dr.Name) = UCase(s) Then
-                        addNTFSforsecureareasfn(dr, s)
+                    If UCase(dr.Name) = UCase(areaname) Then
+                        addNTFSforsecureareasfn(dr, areaname)
                         If eibuildupdatepanel1Label1.Text <> "" Then
                             Throw New Exception(eibuildupdatepanel1Label1.Text)
                         End If
@@ -191,14 +191,14 @@ Partial Public Class eibuild
 
             Next
 
-            For Each s In eisecureareasbyloginname
+            For Each areaname In eisecureareasbyloginname
                 Dim di As New IO.DirectoryInfo(eirealpathtoroot)
                 Dim aryDi As IO.DirectoryInfo() = di.GetDirectories
                 Dim dr As IO.DirectoryInfo
 
                 For Each dr In aryDi
-                    If UCase(dr.Name) = UCase(s) Then
-                        copytemplatefolder(dr, s)
+                    If UCase(dr.Name) = UCase(areaname) Then
+                        copytemplatefolder(dr, areaname)
                     End If
                 Next
 
