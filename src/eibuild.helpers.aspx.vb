@@ -316,7 +316,7 @@ Partial Public Class eibuild
         ' throws. Key lookup is exact and case-sensitive.
         eidefaultrootpath = eisettingval(Array.BinarySearch(eisettingvar, "defaultrootpath"))
         ' Split on commas with no trimming, so spaces around names are kept.
-        eisecureareasbyloginname = CStr(eisettingval(Array.BinarySearch(eisettingvar, "secureareasbyloginname"))).Split(",")
-        eiusersandgroupstoapplymodifyaccesstosecureareas = CStr(eisettingval(Array.BinarySearch(eisettingvar, "usersandgroupstoapplymodifyaccesstosecureareas"))).Split(",")
+        eisecureareasbyloginname = eisettingval(Array.BinarySearch(eisettingvar, "secureareasbyloginname")).Split(",")
+        eiusersandgroupstoapplymodifyaccesstosecureareas = eisettingval(Array.BinarySearch(eisettingvar, "usersandgroupstoapplymodifyaccesstosecureareas")).Split(",")
     End Sub
 End Class
