@@ -189,8 +189,8 @@ Partial Public Class eibuild
     Public Function caniaccessfile(ByVal Path As String, ByVal write As Boolean) As Boolean
         If Not My.Computer.FileSystem.FileExists(Path) Then Return False
 
-        Dim folder As System.IO.FileInfo = FileIO.FileSystem.GetFileInfo(Path)
-        Dim security As System.Security.AccessControl.FileSecurity = folder.GetAccessControl
+        Dim targetfile As System.IO.FileInfo = FileIO.FileSystem.GetFileInfo(Path)
+        Dim security As System.Security.AccessControl.FileSecurity = targetfile.GetAccessControl
         Dim accessRules As System.Security.AccessControl.AuthorizationRuleCollection = security.GetAccessRules(True, True, GetType(System.Security.Principal.SecurityIdentifier))
 
         Dim user As System.Security.Principal.WindowsIdentity = System.Security.Principal.WindowsIdentity.GetCurrent
