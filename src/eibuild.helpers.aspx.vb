@@ -9,19 +9,19 @@ Partial Public Class eibuild
     Inherits System.Web.UI.Page
 
 
-    Private Function copytemplatefolder(ByVal contents2 As System.IO.DirectoryInfo, ByVal arritems1 As String)
-        For Each foldercontents2 In contents2.GetDirectories
+    Private Function copytemplatefolder(ByVal areafolder As System.IO.DirectoryInfo, ByVal areaname As String)
+        For Each foldercontents2 In areafolder.GetDirectories
             For Each subfoldercontents3 In foldercontents2.GetDirectories
                 ' The template folder itself is the copy source and gets no user rights.
                 If UCase(subfoldercontents3.Name) <> "TEMPLATE" Then
                     ' Makes sure a template source exists before copying; CreateDirectory leaves
                     ' an existing folder as it is.
-                    If Not My.Computer.FileSystem.FileExists(MapPath(eivirtpathtorootitem & "\" & contents2.Name & "\" & foldercontents2.Name & "\" & "template")) Then
-                        My.Computer.FileSystem.CreateDirectory(MapPath(eivirtpathtorootitem & "\" & contents2.Name & "\" & foldercontents2.Name & "\" & "template"))
+                    If Not My.Computer.FileSystem.FileExists(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template")) Then
+                        My.Computer.FileSystem.CreateDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template"))
                     End If
                     ' Overwrite is True, so template files replace same-named files in the user's
                     ' folder; files not in the template are kept.
-                    My.Computer.FileSystem.CopyDirectory(MapPath(eivirtpathtorootitem & "\" & contents2.Name & "\" & foldercontents2.Name & "\" & "template"), MapPath(eivirtpathtorootitem & "\" & contents2.Name & "\" & foldercontents2.Name & "\" & subfoldercontents3.Name), True)
+                    My.Computer.FileSystem.CopyDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template"), MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & subfoldercontents3.Name), True)
                     'SECURITY
                     If My.Computer.FileSystem.DirectoryExists(subfoldercontents3.FullName & "\" & "Upload") Then
                         'Add NTFS permissions for current user account to the upload folders
@@ -43,9 +43,9 @@ Partial Public Class eibuild
             Next
         Next
         ' The argument is returned unchanged.
-        Return arritems1
+        Return areaname
     End Function
-    Private Function addNTFSforsecureareasfn(ByVal contents2 As System.IO.DirectoryInfo, ByVal arritems1 As String)
+    Private Function addNTFSforsecureareasfn(ByVal areafolder As System.IO.DirectoryInfo, ByVal areaname As String)
         Try
             Dim objACE1c As New FileSystemAccessRule("Administrators", FileSystemRights.FullControl, InheritanceFlags.ContainerInherit, PropagationFlags.InheritOnly, AccessControlType.Allow)
             Dim objACE2c As New FileSystemAccessRule("Administrators", FileSystemRights.FullControl, InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
@@ -75,12 +75,12 @@ Partial Public Class eibuild
 
             Next
             ' Replaces the root's whole access list with the rules built above.
-            Directory.SetAccessControl(contents2.FullName, objACLc)
+            Directory.SetAccessControl(areafolder.FullName, objACLc)
 
-            For Each foldercontents2 In contents2.GetDirectories
+            For Each foldercontents2 In areafolder.GetDirectories
                 For Each subfoldercontents3 In foldercontents2.GetDirectories
                     If UCase(subfoldercontents3.Name) <> "TEMPLATE" Then
-                        'user can see subfoldercontents3.FullName BUT user canot see contents2.FullName AT ALL
+                        'user can see subfoldercontents3.FullName BUT user canot see areafolder.FullName AT ALL
 
                         'foldercontents2.Name (customers)
                         'subfoldercontents3.Name (customers\username)
@@ -96,7 +96,7 @@ Partial Public Class eibuild
 
                         ' The root and first-level ACLs are read again for each user, so each
                         ' user's rule is added to those of earlier users.
-                        Dim objACLa As DirectorySecurity = Directory.GetAccessControl(contents2.FullName, AccessControlSections.Access)
+                        Dim objACLa As DirectorySecurity = Directory.GetAccessControl(areafolder.FullName, AccessControlSections.Access)
                         Dim objACLb As DirectorySecurity = Directory.GetAccessControl(foldercontents2.FullName, AccessControlSections.Access)
                         Dim objACLd As DirectorySecurity = Directory.GetAccessControl(subfoldercontents3.FullName, AccessControlSections.Access)
 
@@ -105,7 +105,7 @@ Partial Public Class eibuild
                         objACLd.AddAccessRule(objACE1b)
                         objACLd.AddAccessRule(objACE2b)
 
-                        Directory.SetAccessControl(contents2.FullName, objACLa)
+                        Directory.SetAccessControl(areafolder.FullName, objACLa)
                         Directory.SetAccessControl(foldercontents2.FullName, objACLb)
                         Directory.SetAccessControl(subfoldercontents3.FullName, objACLd)
 
@@ -126,7 +126,7 @@ Partial Public Class eibuild
             ' Any failure stops the remaining folders; changes already written stay in place.
             eibuildupdatepanel1Label1.Text = ex.Message
         End Try
-        Return arritems1
+        Return areaname
     End Function
     ''' <summary>
     ''' Returns True only if some rule for the current user or one of its roles allows the right and
