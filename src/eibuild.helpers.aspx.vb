@@ -10,22 +10,22 @@ Partial Public Class eibuild
 
 
     Private Function copytemplatefolder(ByVal areafolder As System.IO.DirectoryInfo, ByVal areaname As String)
-        For Each foldercontents2 In areafolder.GetDirectories
-            For Each subfoldercontents3 In foldercontents2.GetDirectories
+        For Each domainfolder In areafolder.GetDirectories
+            For Each userfolder In domainfolder.GetDirectories
                 ' The template folder itself is the copy source and gets no user rights.
-                If UCase(subfoldercontents3.Name) <> "TEMPLATE" Then
+                If UCase(userfolder.Name) <> "TEMPLATE" Then
                     ' Makes sure a template source exists before copying; CreateDirectory leaves
                     ' an existing folder as it is.
-                    If Not My.Computer.FileSystem.FileExists(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template")) Then
-                        My.Computer.FileSystem.CreateDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template"))
+                    If Not My.Computer.FileSystem.FileExists(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & domainfolder.Name & "\" & "template")) Then
+                        My.Computer.FileSystem.CreateDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & domainfolder.Name & "\" & "template"))
                     End If
                     ' Overwrite is True, so template files replace same-named files in the user's
                     ' folder; files not in the template are kept.
-                    My.Computer.FileSystem.CopyDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & "template"), MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & foldercontents2.Name & "\" & subfoldercontents3.Name), True)
+                    My.Computer.FileSystem.CopyDirectory(MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & domainfolder.Name & "\" & "template"), MapPath(eivirtpathtorootitem & "\" & areafolder.Name & "\" & domainfolder.Name & "\" & userfolder.Name), True)
                     'SECURITY
-                    If My.Computer.FileSystem.DirectoryExists(subfoldercontents3.FullName & "\" & "Upload") Then
+                    If My.Computer.FileSystem.DirectoryExists(userfolder.FullName & "\" & "Upload") Then
                         'Add NTFS permissions for current user account to the upload folders
-                        Dim userid As New NTAccount(foldercontents2.Name, subfoldercontents3.Name)
+                        Dim userid As New NTAccount(domainfolder.Name, userfolder.Name)
                         'Files added to this folder will be viewable 
                         Dim objACE1 As New FileSystemAccessRule(userid, FileSystemRights.Modify, InheritanceFlags.ContainerInherit, PropagationFlags.InheritOnly, AccessControlType.Allow)
                         ' With objACE1 this covers the folder itself, its files and its
@@ -34,10 +34,10 @@ Partial Public Class eibuild
                         Dim objACE2 As New FileSystemAccessRule(userid, FileSystemRights.Modify, InheritanceFlags.ObjectInherit, PropagationFlags.None, AccessControlType.Allow)
                         ' Upload gets the user folder's access list plus these two rules,
                         ' replacing what Upload had.
-                        Dim objACL As DirectorySecurity = Directory.GetAccessControl(subfoldercontents3.FullName, AccessControlSections.Access)
+                        Dim objACL As DirectorySecurity = Directory.GetAccessControl(userfolder.FullName, AccessControlSections.Access)
                         objACL.AddAccessRule(objACE1)
                         objACL.AddAccessRule(objACE2)
-                        Directory.SetAccessControl(subfoldercontents3.FullName & "\" & "Upload", objACL)
+                        Directory.SetAccessControl(userfolder.FullName & "\" & "Upload", objACL)
                     End If
                 End If
             Next
@@ -77,15 +77,15 @@ Partial Public Class eibuild
             ' Replaces the root's whole access list with the rules built above.
             Directory.SetAccessControl(areafolder.FullName, objACLc)
 
-            For Each foldercontents2 In areafolder.GetDirectories
-                For Each subfoldercontents3 In foldercontents2.GetDirectories
-                    If UCase(subfoldercontents3.Name) <> "TEMPLATE" Then
-                        'user can see subfoldercontents3.FullName BUT user canot see areafolder.FullName AT ALL
+            For Each domainfolder In areafolder.GetDirectories
+                For Each userfolder In domainfolder.GetDirectories
+                    If UCase(userfolder.Name) <> "TEMPLATE" Then
+                        'user can see userfolder.FullName BUT user canot see areafolder.FullName AT ALL
 
-                        'foldercontents2.Name (customers)
-                        'subfoldercontents3.Name (customers\username)
+                        'domainfolder.Name (customers)
+                        'userfolder.Name (customers\username)
 
-                        Dim userid As New NTAccount(foldercontents2.Name, subfoldercontents3.Name)
+                        Dim userid As New NTAccount(domainfolder.Name, userfolder.Name)
 
                         ' No inheritance: the user can list the root and the first-level folder
                         ' themselves, but this does not reach sibling user folders.
@@ -97,8 +97,8 @@ Partial Public Class eibuild
                         ' The root and first-level ACLs are read again for each user, so each
                         ' user's rule is added to those of earlier users.
                         Dim objACLa As DirectorySecurity = Directory.GetAccessControl(areafolder.FullName, AccessControlSections.Access)
-                        Dim objACLb As DirectorySecurity = Directory.GetAccessControl(foldercontents2.FullName, AccessControlSections.Access)
-                        Dim objACLd As DirectorySecurity = Directory.GetAccessControl(subfoldercontents3.FullName, AccessControlSections.Access)
+                        Dim objACLb As DirectorySecurity = Directory.GetAccessControl(domainfolder.FullName, AccessControlSections.Access)
+                        Dim objACLd As DirectorySecurity = Directory.GetAccessControl(userfolder.FullName, AccessControlSections.Access)
 
                         objACLa.AddAccessRule(objACE1a)
                         objACLb.AddAccessRule(objACE1a)
@@ -106,18 +106,18 @@ Partial Public Class eibuild
                         objACLd.AddAccessRule(objACE2b)
 
                         Directory.SetAccessControl(areafolder.FullName, objACLa)
-                        Directory.SetAccessControl(foldercontents2.FullName, objACLb)
-                        Directory.SetAccessControl(subfoldercontents3.FullName, objACLd)
+                        Directory.SetAccessControl(domainfolder.FullName, objACLb)
+                        Directory.SetAccessControl(userfolder.FullName, objACLd)
 
                         'SECURITY
-                        If My.Computer.FileSystem.DirectoryExists(subfoldercontents3.FullName & "\" & "Upload") Then
+                        If My.Computer.FileSystem.DirectoryExists(userfolder.FullName & "\" & "Upload") Then
                             'Add NTFS permissions for current user account to the upload folders
                             'Files added to this folder will be viewable 
                             Dim objACE4d As New FileSystemAccessRule(userid, FileSystemRights.ReadAndExecute, InheritanceFlags.None, PropagationFlags.None, AccessControlType.Allow)
                             objACLd.AddAccessRule(objACE4d)
                             ' Upload's access list is replaced by the user folder's list plus read
                             ' on Upload itself.
-                            Directory.SetAccessControl(subfoldercontents3.FullName & "\" & "Upload", objACLd)
+                            Directory.SetAccessControl(userfolder.FullName & "\" & "Upload", objACLd)
                         End If
                     End If
                 Next
