@@ -80,7 +80,7 @@ Partial Public Class eibuild
             For Each domainfolder In areafolder.GetDirectories
                 For Each userfolder In domainfolder.GetDirectories
                     If UCase(userfolder.Name) <> "TEMPLATE" Then
-                        'user can see userfolder.FullName BUT user canot see areafolder.FullName AT ALL
+                        'user can see userfolder.FullName BUT only lists areafolder.FullName and domainfolder.FullName themselves
 
                         'domainfolder.Name (customers)
                         'userfolder.Name (customers\username)
