@@ -1,6 +1,3 @@
-Imports iFileSys = System.IO.File
-Imports iDirSys = System.IO.Directory
-
 Imports System.IO
 Imports System.Security.Principal
 Imports System.Security.AccessControl
