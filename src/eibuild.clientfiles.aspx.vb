@@ -861,15 +861,15 @@ Partial Public Class eibuild
         ' This saves to the same path as the earlier eibg1 image, so it draws the same tab-coloured
         ' bottom row.
         pPointEnd = New System.Drawing.Point(0, eibg1imageheight)
-        Dim imageBackg6body As Bitmap
-        Dim g6body As Graphics
-        imageBackg6body = New Bitmap(1, eibg1imageheight)
-        g6body = Graphics.FromImage(imageBackg6body)
-        g6body.FillRectangle(bGradient1, 0, 0, 1, eibg1imageheight)
-        g6body.DrawLine(bticks0, 0, eibg1imageheight - 1, 0, eibg1imageheight)
-        imageBackg6body.Save(eiasffolder & "/" & eibg1imagename, Imaging.ImageFormat.Png)
-        imageBackg6body.Dispose()
-        g6body.Dispose()
+        Dim imageBackg1again As Bitmap
+        Dim g1again As Graphics
+        imageBackg1again = New Bitmap(1, eibg1imageheight)
+        g1again = Graphics.FromImage(imageBackg1again)
+        g1again.FillRectangle(bGradient1, 0, 0, 1, eibg1imageheight)
+        g1again.DrawLine(bticks0, 0, eibg1imageheight - 1, 0, eibg1imageheight)
+        imageBackg1again.Save(eiasffolder & "/" & eibg1imagename, Imaging.ImageFormat.Png)
+        imageBackg1again.Dispose()
+        g1again.Dispose()
         bGradient1.Dispose()
         bticks0.Dispose()
 
