@@ -82,8 +82,8 @@ Partial Class eibuild
     Protected WithEvents eibuildmanagecatalogstable1 As System.Web.UI.HtmlControls.HtmlTable
     Protected WithEvents eibuildupdatepanel4 As System.Web.UI.UpdatePanel
     ''' <summary>
-    ''' The misspelt "eibuil" prefix here and on the next three fields must match the control IDs in
-    ''' the markup exactly. Correcting it in only one place leaves those fields Nothing.
+    ''' The misspelt "eibuil" prefix here, on the label below and on the remove button must match the
+    ''' control IDs in the markup exactly. Correcting it in only one place leaves those fields Nothing.
     ''' </summary>
     Protected WithEvents eibuilshowcatalogs As System.Web.UI.WebControls.Button
     Protected WithEvents eibuilshowcatalogsLabel1 As System.Web.UI.WebControls.Label
