@@ -178,11 +178,11 @@ Partial Public Class eibuild
             For Each areaname In eisecureareasbyloginname
                 Dim di As New IO.DirectoryInfo(eirealpathtoroot)
                 Dim aryDi As IO.DirectoryInfo() = di.GetDirectories
-                Dim dr As IO.DirectoryInfo
+                Dim areafolder As IO.DirectoryInfo
 
-                For Each dr In aryDi
-                    If UCase(dr.Name) = UCase(areaname) Then
-                        addNTFSforsecureareasfn(dr, areaname)
+                For Each areafolder In aryDi
+                    If UCase(areafolder.Name) = UCase(areaname) Then
+                        addNTFSforsecureareasfn(areafolder, areaname)
                         If eibuildupdatepanel1Label1.Text <> "" Then
                             Throw New Exception(eibuildupdatepanel1Label1.Text)
                         End If
@@ -194,11 +194,11 @@ Partial Public Class eibuild
             For Each areaname In eisecureareasbyloginname
                 Dim di As New IO.DirectoryInfo(eirealpathtoroot)
                 Dim aryDi As IO.DirectoryInfo() = di.GetDirectories
-                Dim dr As IO.DirectoryInfo
+                Dim areafolder As IO.DirectoryInfo
 
-                For Each dr In aryDi
-                    If UCase(dr.Name) = UCase(areaname) Then
-                        copytemplatefolder(dr, areaname)
+                For Each areafolder In aryDi
+                    If UCase(areafolder.Name) = UCase(areaname) Then
+                        copytemplatefolder(areafolder, areaname)
                     End If
                 Next
 
