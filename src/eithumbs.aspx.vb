@@ -24,19 +24,19 @@ Partial Class eithumbs
 		If Not Request.QueryString("eiimgtmbheight") Is Nothing Then
 			If Not Request.QueryString("eiimgtmbheight") = "" Then
 				If Request.QueryString("eiimgtmbheight") = "lrg" Then
-					redirect2(eiimg)
+					addlargeimagebutton(eiimg)
 				Else
 					eiheight = Request.QueryString("eiimgtmbheight")
 				End If
 
 			Else
-				'redirect here
-				redirect(eiimg)
+				'show the full image here
+				showfullimage(eiimg)
 				Exit Sub
 			End If
 		Else
-			'redirect here
-			redirect(eiimg)
+			'show the full image here
+			showfullimage(eiimg)
 			Exit Sub
 		End If
 
@@ -90,7 +90,7 @@ Partial Class eithumbs
 		Return b
 	End Function
 
-	Private Sub redirect(ByVal eiimg As String)
+	Private Sub showfullimage(ByVal eiimg As String)
 		Dim theimage As New System.Web.UI.WebControls.Image
 		theimage.ImageUrl = eiimg
 		theimage.CssClass = "eithumbsimg"
@@ -121,7 +121,7 @@ Partial Class eithumbs
 
 	End Sub
 
-	Private Sub redirect2(ByVal eiimg As String)
+	Private Sub addlargeimagebutton(ByVal eiimg As String)
 		'used for ei.image... tag to redirect to here, other than the thumbnail page, will redirect to the submitted photo's actual picture
 		Dim thebutton As New System.Web.UI.WebControls.Button
 		thebutton.Text = "button1"
