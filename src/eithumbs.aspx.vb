@@ -70,12 +70,12 @@ Partial Class eithumbs
 			If eimg.Width < 2 And eiheight > 149 Then
 				eiheight = 150
 			End If
-			Dim mf As Drawing.Image = eimg.GetThumbnailImage(newwidth, eiheight, Callb, IntPtr.Zero)
+			Dim eithumb As Drawing.Image = eimg.GetThumbnailImage(newwidth, eiheight, Callb, IntPtr.Zero)
 
 			Response.ContentType = "image/jpeg"
 
-			mf.Save(Response.OutputStream, System.Drawing.Imaging.ImageFormat.Jpeg)
-			mf.Dispose()
+			eithumb.Save(Response.OutputStream, System.Drawing.Imaging.ImageFormat.Jpeg)
+			eithumb.Dispose()
 
 
 			eimg.Dispose()
