@@ -86,8 +86,7 @@ Partial Class eithumbs
 
 
 	Function defaultdelegate() As Boolean
-		Dim b As Boolean = False
-		Return b
+		Return False
 	End Function
 
 	Private Sub showfullimage(ByVal eiimg As String)
