@@ -224,7 +224,7 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  End Sub 'private sub readsettingsfiles()
  
  
-   Private Sub EIDATAASPX(ByVal x As String)
+   Private Sub EIDATAASPX(ByVal eidatavirtpath As String)
  eibody2.ID = "eibody3"
  eidefaulthtml.ID = "eidefaulthtmlx"
 Dim eiarr() As String
@@ -233,7 +233,7 @@ Dim eiline2 As String
 Dim eiheaders() As String
  Dim eiddtable As New DataTable
  Dim eiddview As New DataView(eiddtable)
- eiarr = IO.File.ReadAllLines(MapPath(x) & "\data.csv")
+ eiarr = IO.File.ReadAllLines(MapPath(eidatavirtpath) & "\data.csv")
  eiline2 = eiarr(0)
   eiheaders = eiline2.Split(",")
  For Each eisd In eiheaders
