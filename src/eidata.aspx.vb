@@ -147,10 +147,10 @@ On Error GoTo 0
 eivirtpath = Request.CurrentExecutionFilePath.Remove(Request.CurrentExecutionFilePath.Length - Request.Url.Segments((Request.Url.Segments.Length - 1)).Length)
 eirealpath = MapPath(eivirtpath)
 eivirtpathtorootitem = eivirtpath & eidefaultrootpath
- Dim eiret5 As String = "temp"
+ Dim eisecurearealabel As String = "temp"
  Dim eiptsitmp As String = LCase(eiptsi)
  Dim eimyname2 As String = eimyname.Replace("\", "/")
- Dim eistr3 As String
+ Dim eisecureareasbyloginitem As String
  If eiptsi = "" Then
  eiptsi = eihomemenuitem
  Else
@@ -171,20 +171,20 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath & eidefaultrootpath & eiptsi)) = True Then
  If eisecureareasbyloginname(0) <> "placeholder" Then
  eii = 0
- For Each eistr3 In eisecureareasbyloginname
-  If eiptsitmp.Contains(LCase(eistr3)) Then
+ For Each eisecureareasbyloginitem In eisecureareasbyloginname
+  If eiptsitmp.Contains(LCase(eisecureareasbyloginitem)) Then
     If eimyname2.Length <= 3 Then
   Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
-  If (eiptsitmp & "/").StartsWith(LCase(eistr3 & "/" & eimyname2 & "/")) Then
-  If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath & eidefaultrootpath & "/" & eistr3 & "/" & eimyname2)) = True Then
-   eijj = (eistr3 & "/" & eimyname2).Length
-   eiret5 = eistr3 & eiptsi.Remove(0, eijj)
+  If (eiptsitmp & "/").StartsWith(LCase(eisecureareasbyloginitem & "/" & eimyname2 & "/")) Then
+  If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath & eidefaultrootpath & "/" & eisecureareasbyloginitem & "/" & eimyname2)) = True Then
+   eijj = (eisecureareasbyloginitem & "/" & eimyname2).Length
+   eisecurearealabel = eisecureareasbyloginitem & eiptsi.Remove(0, eijj)
    Exit For
   Else
    Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
-  ElseIf eiptsitmp.StartsWith(LCase(eistr3) & "/") Then
+  ElseIf eiptsitmp.StartsWith(LCase(eisecureareasbyloginitem) & "/") Then
   Response.Redirect("eierror.aspx?error=accessdenied&eitp=" & Request.QueryString("eitp") & "&eiptsi=" & Request.QueryString("eiptsi"))
   End If
  End If
@@ -199,8 +199,8 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  eiptsi = eiptsi.TrimStart("/")
  eiptsi = eiptsi.Replace("//", "/")
  eivirtpathtoselecteditem = eivirtpath & eidefaultrootpath & eiptsi
- If eiret5 <> "temp" Then
- eilabel1 = eiret5
+ If eisecurearealabel <> "temp" Then
+ eilabel1 = eisecurearealabel
  Else
  eilabel1 = eiptsi
  End If
