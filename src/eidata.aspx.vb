@@ -204,21 +204,21 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  Else
  eilabel1 = eiptsi
  End If
- Dim eiddtyu As String
+ Dim eilabel1x As String
  Dim eisplitstrarray(), eisplitstrarray2() As String
- Dim eitmp533 As String
+ Dim eilabel1item As String
  If eilabel1.Contains(eiorderingchar) Then
- eiddtyu = ""
+ eilabel1x = ""
  eisplitstrarray = eilabel1.Split("/")
- For Each eitmp533 In eisplitstrarray
- If eitmp533.Contains(eiorderingchar) Then
- eisplitstrarray2 = eitmp533.Split(eiorderingchar)
- eiddtyu = eiddtyu & eisplitstrarray2(1) & "/"
+ For Each eilabel1item In eisplitstrarray
+ If eilabel1item.Contains(eiorderingchar) Then
+ eisplitstrarray2 = eilabel1item.Split(eiorderingchar)
+ eilabel1x = eilabel1x & eisplitstrarray2(1) & "/"
  Else
- eiddtyu = eiddtyu & eitmp533 & "/"
+ eilabel1x = eilabel1x & eilabel1item & "/"
  End If
  Next
- eilabel1 = eiddtyu.TrimEnd("/")
+ eilabel1 = eilabel1x.TrimEnd("/")
  End If
  
  End Sub 'private sub readsettingsfiles()
