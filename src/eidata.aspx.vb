@@ -285,38 +285,38 @@ Dim eiheaders() As String
  eidataframediv1.Visible = False
  eidataframediv2.Disabled = False
  eidataframediv2.Visible = True
- Dim eityydd As New Web.UI.WebControls.HyperLinkColumn
-  Dim eityydd1 As New Web.UI.WebControls.HyperLinkColumn
-  Dim eityydd2 As New Web.UI.WebControls.HyperLinkColumn
-  eityydd.ItemStyle.Width = "200"
-  eityydd1.ItemStyle.Width = "510"
+ Dim eiidcolumn As New Web.UI.WebControls.HyperLinkColumn
+  Dim eifnamecolumn As New Web.UI.WebControls.HyperLinkColumn
+  Dim eilnamecolumn As New Web.UI.WebControls.HyperLinkColumn
+  eiidcolumn.ItemStyle.Width = "200"
+  eifnamecolumn.ItemStyle.Width = "510"
 
-                eityydd.SortExpression = "id"
-				eityydd.HeaderText = "id"
-                eityydd.Target = "_blank"
-				eityydd.DataTextField = "id"
-				eityydd.DataNavigateUrlField = "id"
-				eityydd.DataNavigateUrlFormatString = "eidefault.aspx?eiptsi={0}"
-				eityydd1.SortExpression = "FName"
-				eityydd1.HeaderText = "FName"
-                eityydd1.Target = "_blank"
-				eityydd1.DataTextField = "FName"
-				eityydd1.DataNavigateUrlField = "FName"
-				eityydd1.DataNavigateUrlFormatString = "eidefault.aspx?dispdir=true&eiptsi={0}"
+                eiidcolumn.SortExpression = "id"
+				eiidcolumn.HeaderText = "id"
+                eiidcolumn.Target = "_blank"
+				eiidcolumn.DataTextField = "id"
+				eiidcolumn.DataNavigateUrlField = "id"
+				eiidcolumn.DataNavigateUrlFormatString = "eidefault.aspx?eiptsi={0}"
+				eifnamecolumn.SortExpression = "FName"
+				eifnamecolumn.HeaderText = "FName"
+                eifnamecolumn.Target = "_blank"
+				eifnamecolumn.DataTextField = "FName"
+				eifnamecolumn.DataNavigateUrlField = "FName"
+				eifnamecolumn.DataNavigateUrlFormatString = "eidefault.aspx?dispdir=true&eiptsi={0}"
 
-				eityydd2.SortExpression = "LName"
-				eityydd2.HeaderText = "LName"
-                eityydd2.Target = "_blank"
-				eityydd2.DataTextField = "LName"
-				eityydd2.DataNavigateUrlField = "LName"
-				eityydd2.DataNavigateUrlFormatString = "eidefault.aspx?dispdir=true&eiptsi={0}"
+				eilnamecolumn.SortExpression = "LName"
+				eilnamecolumn.HeaderText = "LName"
+                eilnamecolumn.Target = "_blank"
+				eilnamecolumn.DataTextField = "LName"
+				eilnamecolumn.DataNavigateUrlField = "LName"
+				eilnamecolumn.DataNavigateUrlFormatString = "eidefault.aspx?dispdir=true&eiptsi={0}"
 
  eidatalistresultslist2.AllowSorting = True
  eidatalistresultslist2.AutoGenerateColumns = False
  eidatalistresultslist2.Columns.Clear
- eidatalistresultslist2.Columns.Add(eityydd)
- eidatalistresultslist2.Columns.Add(eityydd1)
- eidatalistresultslist2.Columns.Add(eityydd2)
+ eidatalistresultslist2.Columns.Add(eiidcolumn)
+ eidatalistresultslist2.Columns.Add(eifnamecolumn)
+ eidatalistresultslist2.Columns.Add(eilnamecolumn)
 
  eidatalistresultslist2.DataSource = eiddview
  eidatalistresultslist2.DataBind()
