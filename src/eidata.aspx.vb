@@ -228,7 +228,7 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  eibody2.ID = "eibody3"
  eidefaulthtml.ID = "eidefaulthtmlx"
 Dim eiarr() As String
-Dim eisd As String
+Dim eiheader As String
 Dim eiline2 As String
 Dim eiheaders() As String
  Dim eiddtable As New DataTable
@@ -236,8 +236,8 @@ Dim eiheaders() As String
  eiarr = IO.File.ReadAllLines(MapPath(eidatavirtpath) & "\data.csv")
  eiline2 = eiarr(0)
   eiheaders = eiline2.Split(",")
- For Each eisd In eiheaders
- eiddtable.Columns.Add(eisd)
+ For Each eiheader In eiheaders
+ eiddtable.Columns.Add(eiheader)
  Next
  Dim eii3 As Integer = 0
  Dim eiline3 As String
