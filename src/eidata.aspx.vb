@@ -229,13 +229,11 @@ eivirtpathtorootitem = eivirtpath & eidefaultrootpath
  eidefaulthtml.ID = "eidefaulthtmlx"
 Dim eiarr() As String
 Dim eiheader As String
-Dim eiline2 As String
 Dim eiheaders() As String
  Dim eiddtable As New DataTable
  Dim eiddview As New DataView(eiddtable)
  eiarr = IO.File.ReadAllLines(MapPath(eidatavirtpath) & "\data.csv")
- eiline2 = eiarr(0)
-  eiheaders = eiline2.Split(",")
+  eiheaders = eiarr(0).Split(",")
  For Each eiheader In eiheaders
  eiddtable.Columns.Add(eiheader)
  Next
