@@ -176,8 +176,7 @@ Partial Public Class eisearch
 
                     If Request.QueryString("limitext") <> "" Then
                         eisearchdropdown1.Items.FindByValue(Request.QueryString("limitext")).Selected = True
-                        Dim eitempcatname As String = Request.QueryString("limitext")
-                        eisearchresultslistdropdown4.SelectedValue = eitempcatname
+                        eisearchresultslistdropdown4.SelectedValue = Request.QueryString("limitext")
                     Else
                         eisearchresultslistdropdown4.SelectedIndex = 0
                     End If
@@ -420,8 +419,7 @@ Partial Public Class eisearch
         eisearchresultlist()
     End Sub
     Protected Sub eisearchresultslistdropdown4_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles eisearchresultslistdropdown4.SelectedIndexChanged
-        Dim eicatname As String = eisearchresultslistdropdown4.SelectedValue
-        eisearchdropdown1.SelectedValue = eicatname
+        eisearchdropdown1.SelectedValue = eisearchresultslistdropdown4.SelectedValue
         eisearchresultslistdropdown6.SelectedIndex = 0
         eisearchresultlist()
     End Sub
@@ -433,8 +431,7 @@ Partial Public Class eisearch
         eisearchresultlist()
     End Sub
     Protected Sub eisearchdropdown1_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles eisearchdropdown1.SelectedIndexChanged
-        Dim eicatname As String = eisearchdropdown1.SelectedValue
-        eisearchresultslistdropdown4.SelectedValue = eicatname
+        eisearchresultslistdropdown4.SelectedValue = eisearchdropdown1.SelectedValue
     End Sub
     Protected Sub eisearchresultspageNumsLinkNEXT_Click(ByVal sender As Object, ByVal e As EventArgs) Handles eisearchresultspageNumsLinkNEXT.Click
         Dim eipagenumber As Integer = eisearchresultslistdropdown6.SelectedValue + 1
