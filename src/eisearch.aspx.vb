@@ -582,7 +582,7 @@ Partial Public Class eisearch
         If eisearchbar3listbox1f.SelectedValue = "All Intranet Areas" Then
             eicat1name = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name + "Cat"
         End If
-        Dim eicountdropdown1items As Integer = eisearchresultslistdropdown6.Items.Count
+        Dim eicountdropdown6items As Integer = eisearchresultslistdropdown6.Items.Count
         Dim eicurrentdisp As Integer = eisearchresultslistdropdown6.SelectedValue
         eisearchresultslistdropdown6.Items.Clear()
         Try
@@ -601,7 +601,7 @@ Partial Public Class eisearch
         For i As Integer = 1 To eitotalpages + 1
             eisearchresultslistdropdown6.Items.Add(i)
         Next
-        If eicountdropdown1items <> eisearchresultslistdropdown6.Items.Count Then
+        If eicountdropdown6items <> eisearchresultslistdropdown6.Items.Count Then
             eisearchresultslistdropdown6.SelectedIndex = 0
         Else
             eisearchresultslistdropdown6.Items.FindByValue(eicurrentdisp).Selected = True
