@@ -744,8 +744,7 @@ Partial Public Class eisearch
             eilatestcolumn2.ColumnName = "Pathx"
             eieirecord2.Columns.Add(eilatestcolumn2)
             If eisearchresultslistdropdown6.SelectedValue > 1 Then
-                Dim eixx As Integer = 0
-                For x2 As Integer = eixx To CInt((eisearchresultslistdropdown6.SelectedValue - 1) * eisearchresultslistdropdown1.SelectedValue - 1)
+                For x2 As Integer = 0 To CInt((eisearchresultslistdropdown6.SelectedValue - 1) * eisearchresultslistdropdown1.SelectedValue - 1)
                     eieirecord2.Rows.RemoveAt(0)
                 Next
             End If
