@@ -1123,8 +1123,8 @@ Partial Public Class eisearch
         If My.Computer.FileSystem.FileExists(Server.MapPath("eiskin.ini")) = False Then
             System.IO.File.WriteAllText(Server.MapPath("eiskin.ini"), "1and1=2" & vbCrLf & "2and2=4")
         End If
-        Dim eicase As String
-        Dim eiskindir As String = ""
+        Dim eisecurearealabel As String
+        Dim eiptsilower As String = ""
         Dim d As Integer
         Dim eisettingsarray() As String
         Dim s As Integer
@@ -1198,8 +1198,8 @@ Partial Public Class eisearch
         eirealpath = MapPath(eivirtpath)
         eivirtpathtorootitem = eivirtpath + eidefaultrootpath
         eirealpathtoroot = Server.MapPath(eivirtpathtorootitem)
-        eicase = "temp"
-        eiskindir = LCase(Session("eiptsi"))
+        eisecurearealabel = "temp"
+        eiptsilower = LCase(Session("eiptsi"))
         eimyname = Me.User.Identity.Name.Replace("\", "/")
         If Session("eiptsi") = "" Then
             Session("eiptsi") = eihomemenuitem
@@ -1218,22 +1218,22 @@ Partial Public Class eisearch
             Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
         End If
         On Error GoTo 40
-        Dim eiskinlen As Integer
+        Dim eisecureareaprefixlength As Integer
         If eisecureareasbyloginname(0) <> "placeholder" Then
             d = 0
-            For Each eilogin As String In eisecureareasbyloginname
-                If eiskindir.Contains(LCase(eilogin)) Then
+            For Each eisecureareasbyloginitem As String In eisecureareasbyloginname
+                If eiptsilower.Contains(LCase(eisecureareasbyloginitem)) Then
                     If eimyname.Length <= 3 Then
                         Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                     End If
-                    If (eiskindir + "/").StartsWith(LCase(eilogin + "/" + eimyname + "/")) Then
-                        If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath + eidefaultrootpath + "/" + eilogin + "/" + eimyname)) = True Then
-                            eiskinlen = (eilogin + "/" + eimyname).Length
-                            eicase = eilogin + Session("eiptsi").Remove(0, eiskinlen)
+                    If (eiptsilower + "/").StartsWith(LCase(eisecureareasbyloginitem + "/" + eimyname + "/")) Then
+                        If My.Computer.FileSystem.DirectoryExists(MapPath(eivirtpath + eidefaultrootpath + "/" + eisecureareasbyloginitem + "/" + eimyname)) = True Then
+                            eisecureareaprefixlength = (eisecureareasbyloginitem + "/" + eimyname).Length
+                            eisecurearealabel = eisecureareasbyloginitem + Session("eiptsi").Remove(0, eisecureareaprefixlength)
                         Else
                             Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                         End If
-                    ElseIf eiskindir.StartsWith(LCase(eilogin) + "/") Then
+                    ElseIf eiptsilower.StartsWith(LCase(eisecureareasbyloginitem) + "/") Then
                         Response.Redirect("eierror.aspx?error=accessdenied&eitp=" + Request.QueryString("eitp") + "&eiptsi=" + Request.QueryString("eiptsi"))
                     End If
                 End If
@@ -1249,8 +1249,8 @@ Partial Public Class eisearch
         Session("eiptsi") = Session("eiptsi").Replace("\", "/")
         Session("eiptsi") = Session("eiptsi").TrimStart("/")
         Session("eiptsi") = Session("eiptsi").Replace("//", "/")
-        If eicase <> "temp" Then
-            eilabel1 = eicase
+        If eisecurearealabel <> "temp" Then
+            eilabel1 = eisecurearealabel
         Else
             eilabel1 = Session("eiptsi")
         End If
