@@ -736,13 +736,13 @@ Partial Public Class eisearch
                 query2.reset()
             Catch ex As Exception
             End Try
-            Dim eilatestcolumn As DataColumn = New DataColumn()
-            eilatestcolumn.ColumnName = "Path2"
-            eieirecord2.Columns.Add(eilatestcolumn)
+            Dim eipath2column As DataColumn = New DataColumn()
+            eipath2column.ColumnName = "Path2"
+            eieirecord2.Columns.Add(eipath2column)
 
-            Dim eilatestcolumn2 As DataColumn = New DataColumn()
-            eilatestcolumn2.ColumnName = "Pathx"
-            eieirecord2.Columns.Add(eilatestcolumn2)
+            Dim eipathxcolumn As DataColumn = New DataColumn()
+            eipathxcolumn.ColumnName = "Pathx"
+            eieirecord2.Columns.Add(eipathxcolumn)
             If eisearchresultslistdropdown6.SelectedValue > 1 Then
                 For x2 As Integer = 0 To CInt((eisearchresultslistdropdown6.SelectedValue - 1) * eisearchresultslistdropdown1.SelectedValue - 1)
                     eieirecord2.Rows.RemoveAt(0)
