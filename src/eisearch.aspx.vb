@@ -113,8 +113,8 @@ Partial Public Class eisearch
                                     newitem.Text = "This Area only"
                                     eisearchbar3listbox1f.Items.Add(newitem)
                                 End If
-                                Dim eiscopebardiv2listboxheightx As Integer = eibardiv3f.Style.Item("height").Split("p")(0)
-                                eibardiv3f.Style.Item("height") = eiscopebardiv2listboxheightx + "12" & "px"
+                                Dim eibardiv3heightx As Integer = eibardiv3f.Style.Item("height").Split("p")(0)
+                                eibardiv3f.Style.Item("height") = eibardiv3heightx + "12" & "px"
                                 eisearchbar3listbox1f.Rows = eisearchbar3listbox1f.Rows + 1
                             End If
                         Next
