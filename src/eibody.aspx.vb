@@ -644,7 +644,7 @@ Partial Class eibody
         eisupportinfo1.InnerText = "Support Info"
         eisupportinfo1.HRef = "eibody.aspx?eitp=eisupport&eiptsi=" & escapehandle(eiptsi, "OUT")
 
-        Dim eislideshowpermid As String = "1"
+        Dim eibackendfoldersiconok As String = "1"
 
         If Not eiiprangesallowedtoseebackendfoldersicon(0) = "" Then
 
@@ -662,12 +662,12 @@ Partial Class eibody
                     For eiipcounterx1 = 0 To UBound(eiserveriprange)
 
                         If eiserveriprange(eiipcounterx1) = eiuseriprange(eiipcounterx1) Then
-                            eislideshowpermid = "1"
+                            eibackendfoldersiconok = "1"
                             If eiipcounterx1 = UBound(eiserveriprange) Then
                                 GoTo eibackendipcheckdone
                             End If
                         Else
-                            eislideshowpermid = "0"
+                            eibackendfoldersiconok = "0"
                             Exit For
 
                         End If
@@ -684,17 +684,17 @@ eibackendipcheckdone:
         If Not eiiprangesallowedtoseebackendfoldersicon(0) = "" Then
 
             If UCase(eiiprangesallowedtoseebackendfoldersicon(0)) = UCase("all") Then
-                eislideshowpermid = "1"
+                eibackendfoldersiconok = "1"
 
             End If
 
         End If
 
         If eimyname = "Annonymous" Then
-            eislideshowpermid = "0"
+            eibackendfoldersiconok = "0"
         End If
 
-        If eislideshowpermid = "1" And Not eiuncshare = "0" Then
+        If eibackendfoldersiconok = "1" And Not eiuncshare = "0" Then
             If caniaccessdir(MapPath(eivirtpathtoselecteditem), 1) Then
 
                 If UCase(eiptsi) <> UCase(eihomemenuitem) Then
