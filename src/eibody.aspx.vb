@@ -1169,13 +1169,13 @@ eibackendipcheckdone:
 
         Dim eidinfo1 As New System.IO.DirectoryInfo(MapPath(eivirtpathtoselecteditem))
 
-        For Each fccopiesx As System.IO.FileInfo In eidinfo1.GetFiles
+        For Each eithumbfile As System.IO.FileInfo In eidinfo1.GetFiles
 
 
             If Not eifilestoignore(0) = "" Then
                 eiadditemok = 1
                 For Each eifilestoignoreitem1 As String In eifilestoignore
-                    If UCase(fccopiesx.Name) = UCase(eifilestoignoreitem1) Then
+                    If UCase(eithumbfile.Name) = UCase(eifilestoignoreitem1) Then
                         eiadditemok = 0
                     End If
                 Next
@@ -1185,19 +1185,19 @@ eibackendipcheckdone:
 
                         For Each eithumbfiletypeitem As String In eiimagetypesforthumbs
 
-                            If UCase(fccopiesx.Extension) = UCase("." & eithumbfiletypeitem) Then
+                            If UCase(eithumbfile.Extension) = UCase("." & eithumbfiletypeitem) Then
 
                                 Dim eithumbsimglink As New WebControls.ImageButton
-                                eithumbsimglink.AlternateText = fccopiesx.Name
-                                eithumbsimglink.PostBackUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & fccopiesx.Name
-                                eithumbsimglink.ImageUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & fccopiesx.Name & "&eiimgtmbheight=" & eithumbsize
+                                eithumbsimglink.AlternateText = eithumbfile.Name
+                                eithumbsimglink.PostBackUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & eithumbfile.Name
+                                eithumbsimglink.ImageUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & eithumbfile.Name & "&eiimgtmbheight=" & eithumbsize
 
 
                                 eithumbsimglink.Attributes.Item("Class") = "eithumbsimg"
                                 Dim eithumbsimgdesclink As New WebControls.HyperLink
                                 eithumbsimgdesclink.Attributes.Item("Class") = "eithumbsimgdesc"
-                                eithumbsimgdesclink.NavigateUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & fccopiesx.Name
-                                eithumbsimgdesclink.Text = fccopiesx.Name.ToLower
+                                eithumbsimgdesclink.NavigateUrl = "eithumbs.aspx?eiimg=" & eivirtpathtoselecteditem & "/" & eithumbfile.Name
+                                eithumbsimgdesclink.Text = eithumbfile.Name.ToLower
                                 Dim eitext1count As Int16
                                 If eithumbsimgdesclink.Text.Length > 20 Then
                                     eitext1count = eithumbsimgdesclink.Text.Length - 20
