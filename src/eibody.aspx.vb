@@ -1045,7 +1045,7 @@ eibackendipcheckdone:
 
 
         Dim targetdirx As String = MapPath(eivirtpathtoselecteditem) & "\"
-        Dim uploadedfiles As HttpPostedFile
+        Dim uploadedfile As HttpPostedFile
         Dim targetfilex As String
         Dim eiresulttext As String = ""
 
@@ -1057,17 +1057,17 @@ eibackendipcheckdone:
 
                 For i As Integer = 0 To Request.Files.Count - 1 Step 1
 
-                    uploadedfiles = Request.Files(i)
+                    uploadedfile = Request.Files(i)
 
-                    Dim eiuploadedfilesplit As String() = uploadedfiles.FileName.Split(".")
+                    Dim eiuploadedfilesplit As String() = uploadedfile.FileName.Split(".")
                     Dim eiuploadedfilesplitcount As Integer = eiuploadedfilesplit.Length
 
 
-                    If uploadedfiles Is Nothing Or uploadedfiles.FileName = "" Or uploadedfiles.ContentLength < 1 Then
+                    If uploadedfile Is Nothing Or uploadedfile.FileName = "" Or uploadedfile.ContentLength < 1 Then
                         eiresulttext = "Select a file to upload."
 
                     Else
-                        targetfilex = uploadedfiles.FileName
+                        targetfilex = uploadedfile.FileName
                         targetfilex = System.IO.Path.GetFileName(targetfilex)
 
                         Dim checkfiletypeint As Integer = 0
@@ -1083,8 +1083,8 @@ eibackendipcheckdone:
                         If checkfiletypeint = 1 Then
                             If My.Computer.FileSystem.FileExists(targetdirx & targetfilex) Then
                                 If eibodycheckbox1.Checked = True Then
-                                    uploadedfiles.SaveAs(targetdirx & targetfilex)
-                                    eiresulttext += "Uploaded File: " & uploadedfiles.FileName
+                                    uploadedfile.SaveAs(targetdirx & targetfilex)
+                                    eiresulttext += "Uploaded File: " & uploadedfile.FileName
 
 
                                     If Not eimailto(0) = "" Then
@@ -1096,8 +1096,8 @@ eibackendipcheckdone:
                                                 For Each eimailtoitem As String In eimailto
                                                     Dim eemailx As New System.Net.Mail.MailMessage(eimailfrom, eimailtoitem)
 
-                                                    eemailx.Subject = "User: " & eimyname & ", uploaded file: '" & uploadedfiles.FileName & "'"
-                                                    eemailx.Body = "User: " & eimyname & ", uploaded file: '" & uploadedfiles.FileName & "', on: " & DateTime.Now.ToLongDateString & " " & DateTime.Now.ToShortTimeString
+                                                    eemailx.Subject = "User: " & eimyname & ", uploaded file: '" & uploadedfile.FileName & "'"
+                                                    eemailx.Body = "User: " & eimyname & ", uploaded file: '" & uploadedfile.FileName & "', on: " & DateTime.Now.ToLongDateString & " " & DateTime.Now.ToShortTimeString
                                                     eemailx.IsBodyHtml = True
 
                                                     smtpsvr.Send(eemailx)
@@ -1113,8 +1113,8 @@ eibackendipcheckdone:
                                     eiresulttext = "<a style='color:#A31515'> The file exists, as a precaution you must first select the checkbox above and retry the upload.</a>" & eibodycheckbox1.Value
                                 End If
                             Else
-                                uploadedfiles.SaveAs(targetdirx & targetfilex)
-                                eiresulttext += "Uploaded File: " & uploadedfiles.FileName
+                                uploadedfile.SaveAs(targetdirx & targetfilex)
+                                eiresulttext += "Uploaded File: " & uploadedfile.FileName
 
                                 If Not eimailto(0) = "" Then
 
@@ -1126,8 +1126,8 @@ eibackendipcheckdone:
                                             For Each eimailtoitem As String In eimailto
                                                 Dim eemailx As New System.Net.Mail.MailMessage(eimailfrom, eimailtoitem)
 
-                                                eemailx.Subject = "User: " & eimyname & ", uploaded file: '" & uploadedfiles.FileName & "'"
-                                                eemailx.Body = "User: " & eimyname & ", uploaded file: '" & uploadedfiles.FileName & "', on: " & DateTime.Now.ToLongDateString & " " & DateTime.Now.ToShortTimeString
+                                                eemailx.Subject = "User: " & eimyname & ", uploaded file: '" & uploadedfile.FileName & "'"
+                                                eemailx.Body = "User: " & eimyname & ", uploaded file: '" & uploadedfile.FileName & "', on: " & DateTime.Now.ToLongDateString & " " & DateTime.Now.ToShortTimeString
 
 
                                                 eemailx.IsBodyHtml = True
