@@ -776,15 +776,15 @@ eibackendipcheckdone:
         Me.DataBind()
 
     End Sub
-    Private Sub checklayoutfiles(ByVal x As String)
+    Private Sub checklayoutfiles(ByVal eilayoutdir As String)
         On Error Resume Next
 
-        eilayout = IO.File.ReadAllLines(x & "\eilayout.ini")
+        eilayout = IO.File.ReadAllLines(eilayoutdir & "\eilayout.ini")
 
         If eilayout.GetLength(0) < 1 Then
             If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\eilayout.ini", 1) Then
                 My.Computer.FileSystem.WriteAllText(MapPath(eivirtpathtoselecteditem) & "\eilayout.ini", "1and1=2", False)
-                eilayout = IO.File.ReadAllLines(x & "\eilayout.ini")
+                eilayout = IO.File.ReadAllLines(eilayoutdir & "\eilayout.ini")
 
             End If
 
@@ -878,8 +878,8 @@ eibackendipcheckdone:
 
         eiwritefilecontents += "mailfrom=" & textbox3.Text & vbCrLf
 
-        If caniaccessdir(x, 1) Then
-            IO.File.WriteAllText(x & "\eilayout.ini", eiwritefilecontents)
+        If caniaccessdir(eilayoutdir, 1) Then
+            IO.File.WriteAllText(eilayoutdir & "\eilayout.ini", eiwritefilecontents)
         End If
 
         On Error GoTo 0
