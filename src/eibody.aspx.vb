@@ -648,13 +648,13 @@ Partial Class eibody
 
         If Not eiiprangesallowedtoseebackendfoldersicon(0) = "" Then
 
-            If Request.UserHostAddress.ToString = "127.0.0.1" Then
+            If Request.UserHostAddress = "127.0.0.1" Then
                 eimyname = "AnnonymousLB"
             Else
 
                 For Each eiserveriprange1 As String In eiiprangesallowedtoseebackendfoldersicon
                     Dim eiserveriprange As String() = eiserveriprange1.Split(".")
-                    Dim eiuseriprange As String() = Request.UserHostAddress.ToString.Split(".")
+                    Dim eiuseriprange As String() = Request.UserHostAddress.Split(".")
 
 
                     Dim eiipcounterx1 As Integer
@@ -1353,7 +1353,7 @@ eibackendipcheckdone:
                     For Each eiserveriprange1 As String In eiiprangesallowedtoseeeditcolumn
 
                         Dim eiserveriprange As String() = eiserveriprange1.Split(".")
-                        Dim eiuseriprange As String() = Request.UserHostAddress.ToString.Split(".")
+                        Dim eiuseriprange As String() = Request.UserHostAddress.Split(".")
 
                         Dim eiipcounterx1 As Integer
                         For eiipcounterx1 = 0 To UBound(eiserveriprange)
@@ -1851,14 +1851,14 @@ eieditipcheckdone:
             eisupportlabel1.Text = "<b><br><br>Application Version is: " & eiver & " Trial Version" & vbCrLf
         End If
 
-        If Request.UserHostAddress.ToString = "127.0.0.1" Then
+        If Request.UserHostAddress = "127.0.0.1" Then
             eisupportlabel1.Text = "<b><br><br>Application Version is: " & eiver & " Loopback Connection" & vbCrLf
         End If
 
-        eisupportlabel1.Text += "<b><br><br>Your Username is: " & eimyname.ToString & vbCrLf
+        eisupportlabel1.Text += "<b><br><br>Your Username is: " & eimyname & vbCrLf
 
 
-        eisupportlabel1.Text += "<br><br>Your IP address is: " & Request.UserHostAddress.ToString() & vbCrLf
+        eisupportlabel1.Text += "<br><br>Your IP address is: " & Request.UserHostAddress & vbCrLf
         eisupportlabel1.Text += "<br><br>Your Hostname is: " & System.Net.Dns.GetHostEntry(Context.Request.UserHostAddress).HostName & vbCrLf
 
         eisupportlabel1.Text += "<br><br>Your Server's ip address is: " & Request.ServerVariables("local_addr").ToString & vbCrLf
