@@ -550,7 +550,6 @@ Partial Class eibody
 
                     Dim eiciad1 As New CIODMLib.AdminIndexServer
 
-                    Dim eicatname1 As String
                     Dim eicatscopetype As String
                     Dim eicatscopes() As String
                     Dim eitotalheight As Integer
@@ -558,16 +557,15 @@ Partial Class eibody
                     eisearchbar3listbox1.Items.Clear()
                     Dim eicataddname As String = My.Computer.FileSystem.GetDirectoryInfo(MapPath(".")).Name & "Cat"
 
-                    For Each eicatscope11 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\").GetSubKeyNames
+                    For Each eicatname1 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\").GetSubKeyNames
 
-                        eicatname1 = eicatscope11
 
-                        For Each eicatscopetemp1 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatscope11 & "\Scopes").GetValueNames
+                        For Each eicatscopetemp1 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes").GetValueNames
 
 
                             eicatscopetype = eicatscopetemp1
 
-                            eicatscopes = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatscope11 & "\Scopes", eicatscopetemp1, Nothing).Split(",")
+                            eicatscopes = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes", eicatscopetemp1, Nothing).Split(",")
 
                             If eicatname1 <> "" Then
                                 If eicatscopes(0) = eicataddname & "RootScope" Then
