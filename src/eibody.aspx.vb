@@ -550,7 +550,6 @@ Partial Class eibody
 
                     Dim eiciad1 As New CIODMLib.AdminIndexServer
 
-                    Dim eicatscopetype As String
                     Dim eicatscopes() As String
                     Dim eitotalheight As Integer
 
@@ -560,12 +559,11 @@ Partial Class eibody
                     For Each eicatname1 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\").GetSubKeyNames
 
 
-                        For Each eicatscopetemp1 In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes").GetValueNames
+                        For Each eicatscopevaluename In My.Computer.Registry.LocalMachine.OpenSubKey("SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes").GetValueNames
 
 
-                            eicatscopetype = eicatscopetemp1
 
-                            eicatscopes = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes", eicatscopetemp1, Nothing).Split(",")
+                            eicatscopes = My.Computer.Registry.GetValue("HKEY_LOCAL_MACHINE\SYSTEM\CurrentControlSet\Control\ContentIndex\Catalogs\" & eicatname1 & "\Scopes", eicatscopevaluename, Nothing).Split(",")
 
                             If eicatname1 <> "" Then
                                 If eicatscopes(0) = eicataddname & "RootScope" Then
