@@ -1402,33 +1402,33 @@ eieditipcheckdone:
         End If
         Dim eidinfo1 As New System.IO.DirectoryInfo(MapPath(eivirtpathtoselecteditem))
 
-        Dim eifiledcinfo3 As System.IO.FileInfo()
-        eifiledcinfo3 = eidinfo1.GetFiles
+        Dim eiallfiles As System.IO.FileInfo()
+        eiallfiles = eidinfo1.GetFiles
 
-        Dim eifiledcinfo2 As System.IO.FileInfo()
-        eifiledcinfo2 = Nothing
+        Dim eilistedfiles As System.IO.FileInfo()
+        eilistedfiles = Nothing
 
         If Not eifilestoignore(0) = "" Then
             Dim eiarray5count As Integer = 0
-            For eiarray5count1 = 0 To UBound(eifiledcinfo3)
+            For eiarray5count1 = 0 To UBound(eiallfiles)
                 eiadditemok = 1
                 For Each eifilestoignoreitem1 As String In eifilestoignore
 
-                    If UCase(eifiledcinfo3(eiarray5count1).Name) = UCase(eifilestoignoreitem1) Then
+                    If UCase(eiallfiles(eiarray5count1).Name) = UCase(eifilestoignoreitem1) Then
                         eiadditemok = 0
                     End If
 
                 Next
 
                 If eiadditemok = 1 Then
-                    ReDim Preserve eifiledcinfo2(eiarray5count)
-                    eifiledcinfo2(eiarray5count) = eifiledcinfo3(eiarray5count1)
+                    ReDim Preserve eilistedfiles(eiarray5count)
+                    eilistedfiles(eiarray5count) = eiallfiles(eiarray5count1)
                     eiarray5count += 1
                 End If
 
             Next
         Else
-            eifiledcinfo2 = eifiledcinfo3
+            eilistedfiles = eiallfiles
         End If
         Dim eilabel1x As String = ""
         For Each eiitem1 In eiptsi.Split("/")
@@ -1440,14 +1440,14 @@ eieditipcheckdone:
             End If
         Next
 
-        If eifiledcinfo2 Is Nothing Then
+        If eilistedfiles Is Nothing Then
 
             remitemok = "onlyignoredfilesexist"
 
         Else
-            eibodyfilelist1.DataSource = eifiledcinfo2
+            eibodyfilelist1.DataSource = eilistedfiles
 
-            If UBound(eifiledcinfo3) = -1 Then
+            If UBound(eiallfiles) = -1 Then
                 eibodyframediv1.Visible = False
 
             End If
