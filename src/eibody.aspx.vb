@@ -1409,21 +1409,21 @@ eieditipcheckdone:
         eilistedfiles = Nothing
 
         If Not eifilestoignore(0) = "" Then
-            Dim eiarray5count As Integer = 0
-            For eiarray5count1 = 0 To UBound(eiallfiles)
+            Dim eilistedfilecount As Integer = 0
+            For eifileindex = 0 To UBound(eiallfiles)
                 eiadditemok = 1
                 For Each eifilestoignoreitem1 As String In eifilestoignore
 
-                    If UCase(eiallfiles(eiarray5count1).Name) = UCase(eifilestoignoreitem1) Then
+                    If UCase(eiallfiles(eifileindex).Name) = UCase(eifilestoignoreitem1) Then
                         eiadditemok = 0
                     End If
 
                 Next
 
                 If eiadditemok = 1 Then
-                    ReDim Preserve eilistedfiles(eiarray5count)
-                    eilistedfiles(eiarray5count) = eiallfiles(eiarray5count1)
-                    eiarray5count += 1
+                    ReDim Preserve eilistedfiles(eilistedfilecount)
+                    eilistedfiles(eilistedfilecount) = eiallfiles(eifileindex)
+                    eilistedfilecount += 1
                 End If
 
             Next
