@@ -1535,12 +1535,12 @@ eieditipcheckdone:
             Return (False)
         End If
 
-        Dim DI As System.IO.FileInfo = FileIO.FileSystem.GetFileInfo(Path)
+        Dim targetfile As System.IO.FileInfo = FileIO.FileSystem.GetFileInfo(Path)
         Dim theUserIdentity As WindowsIdentity = WindowsIdentity.GetCurrent()
         Dim thisPrincipal As WindowsPrincipal = Thread.CurrentPrincipal
 
         Dim authRules As System.Security.AccessControl.AuthorizationRuleCollection = _
-        DI.GetAccessControl.GetAccessRules(True, True, _
+        targetfile.GetAccessControl.GetAccessRules(True, True, _
         GetType(System.Security.Principal.SecurityIdentifier))
 
         Dim hasDenyRule As Boolean = False
