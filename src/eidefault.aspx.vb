@@ -1385,14 +1385,14 @@ Public Class eidefault
                                 End If
 
                                 Dim eilink1 As String = "<li id=" & eiactivetabid & "' class='eisinglelevelmenutabno" & eisinglelevelmenutabno & "' onclick=""return selecttab('eisinglelevelmenutabno" & eisinglelevelmenutabno & "');"" >"
-                                Dim name As String = "<a href='eierror.aspx?error=accessdenied' target='" & eigenericitem.target & "' >"
-                                Dim name2 As String = "<a  href='content/" & eiuppernowstring & "/default.htm' target='eiiframesf2' >"
+                                Dim eianchor As String = "<a href='eierror.aspx?error=accessdenied' target='" & eigenericitem.target & "' >"
+                                Dim eibuilderanchor As String = "<a  href='content/" & eiuppernowstring & "/default.htm' target='eiiframesf2' >"
                                 Dim eilink2 As String = "<span>" & eiuppernowstring & "<img src='images/padlock.gif' style='border-width:0px; vertical-align: bottom;' /></a></li>" & vbCrLf
 
                                 eisinglelevelmenudiv1.InnerHtml = eisinglelevelmenudiv1.InnerHtml & eilink1 _
-                                & name & eilink2
+                                & eianchor & eilink2
                                 eimenuintextforbuilder = eimenuintextforbuilder & eilink1 _
-                        & name2 & eilink2
+                        & eibuilderanchor & eilink2
                             End If
                         Else
                             eigenericitem.NavigateUrl = "eierror.aspx?error=accessdenied&" & Request.QueryString.ToString
@@ -1421,14 +1421,14 @@ Public Class eidefault
                             End If
                             Dim eilink1 As String = "<li id=" & eiactivetabid & "' class='eisinglelevelmenutabno" & eisinglelevelmenutabno & "' onclick=""return selecttab('eisinglelevelmenutabno" & eisinglelevelmenutabno & "');"" >"
 
-                            Dim name As String = "<a href='" & eigenericitem.NavigateUrl & "' target='" & eigenericitem.target & "' >"
-                            Dim name2 As String = "<a href='content/" & contents1.Name & "/default.htm' target='eiiframesf2' >"
+                            Dim eianchor As String = "<a href='" & eigenericitem.NavigateUrl & "' target='" & eigenericitem.target & "' >"
+                            Dim eibuilderanchor As String = "<a href='content/" & contents1.Name & "/default.htm' target='eiiframesf2' >"
 
                             Dim eilink2 As String = "<span>" & eiuppernowstring & "</span></a></li>" & vbCrLf
                             eisinglelevelmenudiv1.InnerHtml = eisinglelevelmenudiv1.InnerHtml & eilink1 _
-                            & name & eilink2
+                            & eianchor & eilink2
                             eimenuintextforbuilder = eimenuintextforbuilder & eilink1 _
-                        & name2 & eilink2
+                        & eibuilderanchor & eilink2
                         End If
                     Else
                         eigenericitem.SelectAction = TreeNodeSelectAction.SelectExpand
@@ -1643,14 +1643,14 @@ Public Class eidefault
                             End If
 
                             Dim eilink1 As String = "<li id=" & eiactivetabid & "' class='eisinglelevelmenutabno" & eisinglelevelmenutabno & "' onclick=""return selecttab('eisinglelevelmenutabno" & eisinglelevelmenutabno & "');"" >"
-                            Dim name As String = "<a href='" & item2.NavigateUrl & "' target='" & item2.target & "' >"
-                            Dim name2 As String = "<a href='content/" & contents.Name & "/default.htm' target='eiiframesf2' >"
+                            Dim eianchor As String = "<a href='" & item2.NavigateUrl & "' target='" & item2.target & "' >"
+                            Dim eibuilderanchor As String = "<a href='content/" & contents.Name & "/default.htm' target='eiiframesf2' >"
                             Dim eilink2 As String = "<span>" & contents.Name & "</span></a></li>" & vbCrLf
 
                             eisinglelevelmenudiv1.InnerHtml = eisinglelevelmenudiv1.InnerHtml & eilink1 _
-                            & name & eilink2
+                            & eianchor & eilink2
                             eimenuintextforbuilder = eimenuintextforbuilder & eilink1 _
-                            & name2 & eilink2
+                            & eibuilderanchor & eilink2
                         End If
                     Else
                         eisidetreeview1.Nodes.Add(item2)
