@@ -1595,12 +1595,12 @@ Public Class eidefault
 
     Private Sub getfiles(ByVal contents1 As DirectoryInfo, ByVal item1 As Object, ByVal isroot As Integer)
 
-        Dim contents As FileInfo
+        Dim eifile As FileInfo
         Dim eifilename As String()
 
-        For Each contents In contents1.GetFiles()
+        For Each eifile In contents1.GetFiles()
             eiselecteditem = contents1.Name
-            eifilename = New String() {Path.GetFileNameWithoutExtension(contents.Name)}
+            eifilename = New String() {Path.GetFileNameWithoutExtension(eifile.Name)}
             Dim item2 As Object
             If eithispage = "EIDEFAULT.ASPX" Then
                 item2 = New MenuItem(eifilename(0))
@@ -1608,7 +1608,7 @@ Public Class eidefault
                 item2 = New TreeNode(eifilename(0))
             End If
 
-            itemoptions(contents1, item2, contents.Name)
+            itemoptions(contents1, item2, eifile.Name)
 
             eiadditemok = 1
 
@@ -1617,7 +1617,7 @@ Public Class eidefault
                 Dim eivar, eiarrayval As String
 
                 For Each eiarrayval In eifilestoignore
-                    If UCase(contents.Name) = UCase(eiarrayval) Then
+                    If UCase(eifile.Name) = UCase(eiarrayval) Then
                         eiadditemok = 0
                     End If
 
@@ -1636,7 +1636,7 @@ Public Class eidefault
                         If UCase(eitopmenutabson) = "1" Then
                             eisinglelevelmenutabno = eisinglelevelmenutabno + 1
                             Dim eiarray1 As String() = eihomemenuitem.Split("/")
-                            If UCase(contents.Name) = UCase(eiarray1(0)) Then
+                            If UCase(eifile.Name) = UCase(eiarray1(0)) Then
                                 eiactivetabid = "'eisinglelevelmenutabnoactive"
                             Else
                                 eiactivetabid = "'eisinglelevelmenutabno" & eisinglelevelmenutabno
@@ -1644,8 +1644,8 @@ Public Class eidefault
 
                             Dim eilink1 As String = "<li id=" & eiactivetabid & "' class='eisinglelevelmenutabno" & eisinglelevelmenutabno & "' onclick=""return selecttab('eisinglelevelmenutabno" & eisinglelevelmenutabno & "');"" >"
                             Dim eianchor As String = "<a href='" & item2.NavigateUrl & "' target='" & item2.target & "' >"
-                            Dim eibuilderanchor As String = "<a href='content/" & contents.Name & "/default.htm' target='eiiframesf2' >"
-                            Dim eilink2 As String = "<span>" & contents.Name & "</span></a></li>" & vbCrLf
+                            Dim eibuilderanchor As String = "<a href='content/" & eifile.Name & "/default.htm' target='eiiframesf2' >"
+                            Dim eilink2 As String = "<span>" & eifile.Name & "</span></a></li>" & vbCrLf
 
                             eisinglelevelmenudiv1.InnerHtml = eisinglelevelmenudiv1.InnerHtml & eilink1 _
                             & eianchor & eilink2
