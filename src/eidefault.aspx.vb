@@ -1614,7 +1614,7 @@ Public Class eidefault
 
             If Not eifilestoignore(0) = "" Then
 
-                Dim eivar, eiarrayval As String
+                Dim eiarrayval As String
 
                 For Each eiarrayval In eifilestoignore
                     If UCase(eifile.Name) = UCase(eiarrayval) Then
