@@ -1596,16 +1596,16 @@ Public Class eidefault
     Private Sub getfiles(ByVal contents1 As DirectoryInfo, ByVal item1 As Object, ByVal isroot As Integer)
 
         Dim eifile As FileInfo
-        Dim eifilename As String()
+        Dim eifilename As String
 
         For Each eifile In contents1.GetFiles()
             eiselecteditem = contents1.Name
-            eifilename = New String() {Path.GetFileNameWithoutExtension(eifile.Name)}
+            eifilename = Path.GetFileNameWithoutExtension(eifile.Name)
             Dim item2 As Object
             If eithispage = "EIDEFAULT.ASPX" Then
-                item2 = New MenuItem(eifilename(0))
+                item2 = New MenuItem(eifilename)
             Else
-                item2 = New TreeNode(eifilename(0))
+                item2 = New TreeNode(eifilename)
             End If
 
             itemoptions(contents1, item2, eifile.Name)
