@@ -919,7 +919,6 @@ Public Class eidefault
 
     Public Function eicapitalise(ByVal eistring1 As String, ByVal splitchar As String) As String
 
-        Dim eiexitval As String
         Dim eireconstructedstring As String = ""
 
         For Each eiarrayval As String In eistring1.Split(New String() {splitchar}, StringSplitOptions.None)
@@ -928,13 +927,10 @@ Public Class eidefault
         Next
 
         eireconstructedstring = eireconstructedstring.TrimEnd("/")
-        eiexitval = eireconstructedstring
-        Return eiexitval
+        Return eireconstructedstring
 
     End Function
     Private Function escapehandle(ByVal eiptsiescapehandle As String, ByVal escapehandleio As String) As String
-
-        Dim eiexitval As String
 
         If eiptsiescapehandle = "" Then
             eiptsiescapehandle = eihomemenuitem
@@ -971,8 +967,7 @@ Public Class eidefault
 
         End If
         eiptsiescapehandle = eiptsiescapehandle.Trim(vbNullChar)
-        eiexitval = eiptsiescapehandle
-        Return eiexitval
+        Return eiptsiescapehandle
 
     End Function
     Private Sub itemoptions(ByVal contents As DirectoryInfo, ByVal item1 As Object, ByVal filename As String)
