@@ -626,7 +626,7 @@ Public Class eidefault
 
         Dim eipos As Integer
 
-        If Request.Browser.Browser.ToString.StartsWith("AppleMAC") Then
+        If Request.Browser.Browser.StartsWith("AppleMAC") Then
             eitopmenutabson = "1"
             If UCase(eiheaderautosizetologoheight) = "1" Then
                 If My.Computer.FileSystem.FileExists(Server.MapPath(eilogoname)) = True Then
