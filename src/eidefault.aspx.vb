@@ -859,7 +859,7 @@ Public Class eidefault
         End If
         eisidelabel1.Text = eisidelabel1.Text.TrimEnd("/")
 
-        If UCase(eisidelabel1.Text).IndexOf(UCase(eimyname).Replace("\", "/")) > 0 Then 'removes username from start of stub
+        If UCase(eisidelabel1.Text).IndexOf(UCase(eimyname).Replace("\", "/")) > 0 Then 'cuts the stub off where the username begins
             eisidelabel1.Text = eisidelabel1.Text.Remove(UCase(eisidelabel1.Text).IndexOf(UCase(eimyname).Replace("\", "/"))).Trim("/")
         End If
 

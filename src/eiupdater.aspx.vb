@@ -47,7 +47,7 @@ Partial Public Class eiupdater
             ' Download a file.
             request.Method = WebRequestMethods.Ftp.DownloadFile
 
-            ' Get the ftpwebrequest.
+            ' Get the ftpwebresponse.
             Using ftpresponse As FtpWebResponse = request.GetResponse()
                 Using responseStream As Stream = ftpresponse.GetResponseStream()
                     ' Store the file.
