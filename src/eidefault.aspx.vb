@@ -881,14 +881,14 @@ Public Class eidefault
 
     End Sub
 
-    Private Sub checklayoutfiles(ByVal eifolderpath As String)
+    Private Sub checklayoutfiles(ByVal eilayoutdir As String)
         On Error Resume Next
-        eilayout = File.ReadAllLines(eifolderpath & "\" & "eilayout.ini")
+        eilayout = File.ReadAllLines(eilayoutdir & "\" & "eilayout.ini")
 
         If eilayout.GetLength(0) < 1 Then
             If caniaccessfile(MapPath(eivirtpathtoselecteditem) & "\" & "eilayout.ini", True) Then
                 My.Computer.FileSystem.WriteAllText(MapPath(eivirtpathtoselecteditem) & "\" & "eilayout.ini", "1and1=2", False)
-                eilayout = File.ReadAllLines(eifolderpath & "\" & "eilayout.ini")
+                eilayout = File.ReadAllLines(eilayoutdir & "\" & "eilayout.ini")
             End If
         End If
 
