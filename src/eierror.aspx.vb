@@ -71,7 +71,7 @@ Partial Public Class eierror
 
 #End Region
 
-#Region "eierrors.ini - User interactions"
+#Region "User interactions"
     Protected Sub eilicensebutton1_Click(sender As Object, e As EventArgs) Handles eilicensebutton1.Click
         My.Computer.Registry.SetValue("HKEY_LOCAL_MACHINE\SOFTWARE\EasyIntranet\" & My.Computer.FileSystem.GetName(MapPath(".")), "SerialNumber", eilicenseinput1.Text)
         eiretrybutton1.Visible = True

@@ -71,9 +71,6 @@ Namespace CIODMLib
         Private ReadOnly scopes As RegistryKey
         Private ReadOnly scopePath As String
 
-        Public Sub New()
-        End Sub
-
         Friend Sub New(ByVal scopesKey As RegistryKey, ByVal path As String)
             scopes = scopesKey
             scopePath = path
